@@ -4,8 +4,6 @@ Imports System.Text
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hWnd As IntPtr, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Long) As Long
-
 #Region "Drag&Drop"
 
     Private Emlfiles As Object

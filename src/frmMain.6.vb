@@ -394,7 +394,7 @@ Partial Public Class frmMain
 			"Option", "MailPath", "")
 		If myMailPath = "" Then
 			MailPath = IO.Path.Combine(execPath, "mail")
-			temp = Strings.Left(MailPath, InStrRev(MailPath, "\") - 1)
+			temp = Strings.Left(MailPath, InStrRev(MailPath, IO.Path.DirectorySeparatorChar) - 1)
 			Call SaveSetting(Assembly.GetExecutingAssembly().GetName().Name,
 				"Option", "MailPath", temp)
 		Else

@@ -4,12 +4,6 @@ Imports System.Int32
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' This binds the ANSI entry point, and Declare marshals strings as ANSI by default, so file
-    ''' paths pass through the system code page and characters outside it cannot reach the shell.
-    ''' ShellExecute reports success with a return value greater than 32.
-    ''' </summary>
-    Private Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hWnd As IntPtr, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Long) As Long
     '------------------------------------------------------
     '   Form変数定義
     '------------------------------------------------------

@@ -21,9 +21,8 @@ Public Class frmOption
 #Region "フォームの初期化/終了処理"
     Private Sub frmOption_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        ' Drops the last path segment, e.g. "C:\data\mail" gives "C:\data". MailPath must contain
-        ' a backslash, since InStrRev returns 0 otherwise and Left gets a length of -1.
-        savePath = Left(MailPath, InStrRev(MailPath, "\") - 1)
+        ' Drops the last path segment, e.g. "C:\data\mail" gives "C:\data".
+        savePath = Strings.Left(MailPath, InStrRev(MailPath, IO.Path.DirectorySeparatorChar) - 1)
         TextBox1.Text = savePath
         ' svTabPageNo is written back in the Closed handler, so the dialog reopens on the last tab
         ' shown, even after Cancel.
@@ -263,7 +262,7 @@ Public Class frmOption
         Dim tmpMailPath As String
         ' MailPath itself is not changed by this dialog, so this is the folder in use at open
         ' time. savePath differs only if Button3 picked another folder.
-        tmpMailPath = Left(MailPath, InStrRev(MailPath, "\") - 1)
+        tmpMailPath = Strings.Left(MailPath, InStrRev(MailPath, IO.Path.DirectorySeparatorChar) - 1)
 
 
         '**** 全般 *******************************
@@ -527,7 +526,7 @@ Public Class frmOption
         frm1.FolderBrowserDialog1.Description = "vmgViewerのメールを保存するフォルダを選択して下さい。"
         ' FolderBrowserDialog1 belongs to frm1 and is shared, so these properties are reset on
         ' each use.
-        frm1.FolderBrowserDialog1.SelectedPath = Left(MailPath, InStrRev(MailPath, "\") - 1)
+        frm1.FolderBrowserDialog1.SelectedPath = Strings.Left(MailPath, InStrRev(MailPath, IO.Path.DirectorySeparatorChar) - 1)
         frm1.FolderBrowserDialog1.ShowNewFolderButton = False
 
         ' Any result other than Cancel is taken as a new folder.

@@ -6,12 +6,6 @@ Imports mshtml
 
 Module mGlobal
 
-    Declare Function SHGetFileInfo Lib "shell32.dll" Alias "SHGetFileInfo" (ByVal pszPath As String, ByVal _
-    dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As IntPtr
-
-    Declare Function PathCompactPathEx Lib "shlwapi.dll" Alias "PathCompactPathExA" _
-        (ByVal pszOut As String, ByVal pszSrc As String, ByVal cchMax As Long, ByVal dwFlags As Long) As Long
-
     Public Structure SHFILEINFO
         Public hIcon As IntPtr                      ' : ファイルに関連付けられたアイコンのハンドル 
         Public iIcon As Integer                      ' : アイコンリスト内のインデックス 

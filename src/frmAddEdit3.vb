@@ -1,0 +1,3 @@
+Public Class frmAddEdit3
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class frmAddSearch
+    Inherits System.Windows.Forms.Form
+End Class

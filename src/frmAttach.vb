@@ -1,0 +1,3 @@
+Public Class frmAttach
+    Inherits System.Windows.Forms.Form
+End Class

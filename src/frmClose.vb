@@ -1,0 +1,3 @@
+Public Class frmClose
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class frmFolderInfo
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class frmMailInfo
+    Inherits System.Windows.Forms.Form
+End Class

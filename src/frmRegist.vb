@@ -1,0 +1,3 @@
+Public Class frmRegist
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class frmSecPass
+    Inherits System.Windows.Forms.Form
+End Class

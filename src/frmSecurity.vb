@@ -1,0 +1,3 @@
+Public Class frmSecurity
+    Inherits System.Windows.Forms.Form
+End Class
