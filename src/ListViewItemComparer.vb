@@ -16,6 +16,7 @@ Namespace vmgCollection.ListView
         Private _column As Integer
         Private _order As SortOrder = SortOrder.None
         Private _columnModes() As ComparerMode
+        Private _positions As New Hashtable
 
         Public Property Column() As Integer
             Get
@@ -53,8 +54,11 @@ Namespace vmgCollection.ListView
         End Property
 
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
+            ' Mono の並べ替えは安定でないため、同じ値の項目（SortOrder.None では全項目）は
+            ' 並べ替え前の順に置く
+            Dim tie As Integer = Position(CType(x, ListViewItem)) - Position(CType(y, ListViewItem))
             If _order = SortOrder.None Then
-                Return 0
+                Return tie
             End If
 
             Dim xText As String = SubItemText(CType(x, ListViewItem))
@@ -77,7 +81,21 @@ Namespace vmgCollection.ListView
             If _order = SortOrder.Descending Then
                 result = -result
             End If
+            If result = 0 Then
+                Return tie
+            End If
             Return result
+        End Function
+
+        ' 項目の並べ替え前の位置（知らない項目が来たら、その時の一覧の順を覚え直す）
+        Private Function Position(ByVal item As ListViewItem) As Integer
+            If Not _positions.ContainsKey(item) Then
+                _positions.Clear()
+                For Each it As ListViewItem In item.ListView.Items
+                    _positions(it) = _positions.Count
+                Next
+            End If
+            Return CInt(_positions(item))
         End Function
 
         Private Function SubItemText(ByVal item As ListViewItem) As String
