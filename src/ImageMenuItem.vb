@@ -77,6 +77,10 @@ Public Class ImageMenuItem
             format.Alignment = StringAlignment.Far
             e.Graphics.DrawString(ShortcutText, font, brush, textRect, format)
         End Using
+        ' サブメニューの矢印（Mono はオーナードローの項目に描かない）
+        If IsParent Then
+            ControlPaint.DrawMenuGlyph(e.Graphics, e.Bounds.Right - ImageWidth, e.Bounds.Top + (e.Bounds.Height - ImageWidth) \ 2, ImageWidth, ImageWidth, MenuGlyph.Arrow)
+        End If
         MyBase.OnDrawItem(e)
     End Sub
 
