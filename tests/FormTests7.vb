@@ -23,32 +23,19 @@ Public Class FormTests7
     End Sub
 
     <Fact>
-    Public Sub ImportAndRebuildShowProgress()
+    Public Sub RebuildShowsProgressWindow()
         Run(Sub()
-                Dim dir = Path.Combine(Path.GetTempPath(), "vmgViewer.Tests.forms7")
-                Directory.CreateDirectory(dir)
-                Dim eml = Path.Combine(dir, "a.eml")
-                File.WriteAllText(eml, "Message-ID: <a1@example.jp>" & vbCrLf & "From: taro@example.jp" & vbCrLf &
-                                  "Date: Fri, 5 Mar 2010 14:07:09 +0900" & vbCrLf & "Subject: test" & vbCrLf & vbCrLf & "body" & vbCrLf)
                 Dim f = StartFresh()
-                ' The work runs on the UI thread: what frmRun shows is read whenever the tree repaints.
+                ' The rebuild runs on the UI thread: what frmRun shows is read when it repaints the
+                ' main window.
                 Dim seen As New List(Of String)
-                Dim look As PaintEventHandler = Sub()
-                                                    For Each r In Application.OpenForms.OfType(Of frmRun)()
-                                                        seen.Add(r.Label1.Text.Split(CChar(vbCr))(0) & "|" & If(r.ProgressBar1.Visible, r.Label2.Text & r.Label3.Text, r.Size.ToString()))
-                                                    Next
-                                                End Sub
-                AddHandler f.TreeView1.Paint, look
-                AddHandler f.Paint, look
-                f.OpenFileDialog1.FileName = eml
-                OnMessage(DialogResult.No)
-                OnDialog(Sub(dlg) dlg.DialogResult = DialogResult.OK)
-                OnMessage(DialogResult.OK)
-                OnMessage(DialogResult.OK)
-                f.menuOpen.PerformClick()
+                AddHandler f.Paint, Sub()
+                                        For Each r In Application.OpenForms.OfType(Of frmRun)()
+                                            seen.Add(r.Label1.Text.Split(CChar(vbCr))(0) & "|" & r.ProgressBar1.Visible & "|" & r.Size.ToString())
+                                        Next
+                                    End Sub
                 f.menuRebuild.PerformClick()
-                Console.WriteLine(String.Join(vbLf, seen))
-                Console.WriteLine(String.Join(vbLf, Messages))
+                Assert.Contains("インデックスを再構築しています．．．|False|{Width=270, Height=105}", seen)
                 Assert.Empty(Application.OpenForms.OfType(Of frmRun)())
                 f.Close()
             End Sub)
@@ -61,7 +48,7 @@ Public Class FormTests7
                 f.Close()
                 Dim c = Application.OpenForms.OfType(Of frmClose)().Last()
                 Assert.True(c.Visible)
-                Console.WriteLine(c.Text & ": " & c.Label1.Text)
+                Assert.StartsWith("vmgViewerを終了しています", c.Label1.Text)
                 Assert.NotEqual("", GetSetting("vmgViewer", "Settings", "MainX", ""))
                 For Each c In Application.OpenForms.OfType(Of frmClose)().ToList()
                     c.Close()
@@ -82,7 +69,6 @@ Public Class FormTests7
                       End Sub)
                 OnMessage(DialogResult.OK)
                 Dim f = StartMain()
-                Console.WriteLine(String.Join(vbLf, Messages))
                 Assert.Equal("エラー: パスワードが違います。　　", Messages(1))
                 Assert.True(f.Visible)
                 f.Close()
@@ -98,7 +84,8 @@ Public Class FormTests7
                 ' xdotool finds windows by ASCII names only: the child's window is the new one.
                 Dim before = Xdo("search --onlyvisible --name vmgViewer").Split(CChar(vbLf))
                 Dim psi = New ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False}
-                psi.EnvironmentVariables("HOME") = Environment.GetEnvironmentVariable("HOME")
+                ' The child reads the settings store the test host writes (Mono keeps it under this folder).
+                psi.EnvironmentVariables("HOME") = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
                 Dim child = Process.Start(psi)
                 Try
                     Dim win = ""
@@ -108,7 +95,6 @@ Public Class FormTests7
                         Thread.Sleep(200)
                     Next
                     Assert.NotEqual("", win)
-                    Console.WriteLine(Xdo("getwindowname " & win))
                     Xdo("windowfocus --sync " & win)
                     Xdo("key Escape")
                     Assert.True(child.WaitForExit(20000))
@@ -135,7 +121,6 @@ Public Class FormTests7
                              s.Button1.PerformClick()
                          End Sub)
                 f.menuOption.PerformClick()
-                Console.WriteLine(String.Join(vbLf, Messages))
                 Assert.Equal("on", GetSetting("vmgViewer", "Option", "Security", ""))
                 Dim stored = GetSetting("vmgViewer", "Option", "SecPass", "")
                 Assert.NotEqual("tora7", stored)
@@ -160,7 +145,6 @@ Public Class FormTests7
                 OnMessage(DialogResult.OK)
                 OnMessage(DialogResult.OK)
                 f.menuRegist.PerformClick()
-                Console.WriteLine(String.Join(vbLf, Messages))
                 Assert.Equal(2, Messages.Where(Function(m) m = "エラー: メールアドレスまたは登録コードが正しくありません。　　").Count())
                 Assert.Equal("vmgViewer [試用版]", f.Text)
                 Assert.Equal("OFF", optRegist)
@@ -181,7 +165,6 @@ Public Class FormTests7
                              a.Button1.PerformClick()
                          End Sub)
                 f.menuVersion.PerformClick()
-                Console.WriteLine(shown)
                 Assert.Equal("vmgViewer バージョン 1.4.6", shown)
                 f.Close()
             End Sub)
