@@ -117,7 +117,7 @@ Partial Public Class frmMain
                             '件名取得
 
                         Case "subject"
-                            strFields(1) = Replace(varEmlfile(lngI), "Subject:", "", 1, 8)
+                            strFields(1) = Replace(varEmlfile(lngI), "Subject:", "", 1, 8, CompareMethod.Text)
                             strFields(1) = Replace(strFields(1), " ", "", 1, 1)
                             ' Tab is the field separator and a line break would split the record,
                             ' so both become spaces.

@@ -1,0 +1,258 @@
+''' <summary>
+''' Import, index, sorting rules and search: the jobs that read mail through the BASP21
+''' replacement. The mail files are made here.
+''' </summary>
+Public Class ImportTests
+
+    ' 2通入りの .vmg（2通目は SMS）
+    Private Const Vmg As String = "BEGIN:VMSG
+VERSION:1.1
+X-IRMC-STATUS:READ
+X-IRMC-BOX:INBOX
+X-JPG-FOLDERNO:0
+BEGIN:VCARD
+VERSION:2.1
+EMAIL:taro@example.jp
+END:VCARD
+BEGIN:VENV
+BEGIN:VCARD
+VERSION:2.1
+EMAIL:me@example.jp
+END:VCARD
+BEGIN:VENV
+BEGIN:VBODY
+Date: Fri, 5 Mar 2010 14:07:09 +0900
+From: taro@example.jp
+Subject: =?ISO-2022-JP?B?GyRCMnE1RBsoQg==?=
+Content-Type: text/plain; charset=Shift_JIS
+
+明日の会議は十時からです。
+END:VBODY
+END:VENV
+END:VENV
+END:VMSG
+BEGIN:VMSG
+VERSION:1.1
+X-IRMC-STATUS:READ
+X-IRMC-BOX:INBOX
+X-IRMC-TYPE:SMS
+BEGIN:VCARD
+VERSION:2.1
+TEL:09012345678
+END:VCARD
+BEGIN:VENV
+BEGIN:VCARD
+VERSION:2.1
+TEL:09087654321
+END:VCARD
+BEGIN:VENV
+BEGIN:VBODY
+Date: Sat, 6 Mar 2010 09:30:00 +0900
+
+駅に着きました
+END:VBODY
+END:VENV
+END:VENV
+END:VMSG
+"
+
+    ' JIS の件名（折り返し）、base64 の本文、添付1つ
+    Private Const MailA As String = "From: =?ISO-2022-JP?B?GyRCOzNFREJATzobKEI=?= <taro@example.jp>
+To: me@example.jp
+Subject: =?ISO-2022-JP?B?GyRCMnE1RCROGyhC?=
+ =?ISO-2022-JP?B?GyRCJCpDTiRpJDsbKEI=?=
+Date: Fri, 5 Mar 2010 14:07:09 +0900
+Message-ID: <a1@example.jp>
+MIME-Version: 1.0
+Content-Type: multipart/mixed; boundary=""XYZ""
+
+--XYZ
+Content-Type: text/plain; charset=ISO-2022-JP
+Content-Transfer-Encoding: base64
+
+GyRCTEBGfCROMnE1RCRPPT07fiQrJGkkRyQ5ISMbKEINCg==
+--XYZ
+Content-Type: image/jpeg; name=""=?ISO-2022-JP?B?GyRCPEw/PxsoQi5qcGc=?=""
+Content-Disposition: attachment
+Content-Transfer-Encoding: base64
+
+/9j/4EpGSUY=
+--XYZ--
+"
+
+    ' 生の Shift_JIS の件名、quoted-printable の本文
+    Private Const MailB As String = "From: hanako@example.jp
+Subject: お昼ごはん
+Date: Sat, 6 Mar 2010 12:00:00 +0900
+Content-Type: text/plain; charset=Shift_JIS
+Content-Transfer-Encoding: quoted-printable
+
+=89=77=91=4F=82=CC=83=4A=83=74=83=46=82=C5=91=D2=82=C1=82=C4=82=A2=82=DC=
+=82=B7=81=42
+See you at noon.
+"
+
+    Private Shared ReadOnly Sjis As Text.Encoding = Text.Encoding.GetEncoding(932)
+
+    ' 入力ファイルを一時フォルダに作る（名前, 中身, 名前, 中身, ...）
+    Private Shared Function MakeFiles(ByVal ParamArray files() As String) As String
+        Dim dir = Path.Combine(Path.GetTempPath(), "vmgViewer.Tests.input")
+        If Directory.Exists(dir) Then Directory.Delete(dir, True)
+        Directory.CreateDirectory(dir)
+        For i = 0 To files.Length - 1 Step 2
+            File.WriteAllText(Path.Combine(dir, files(i)), files(i + 1).Replace(vbLf, vbCrLf), Sjis)
+        Next
+        Return dir
+    End Function
+
+    Private Shared ReadOnly Property Inbox() As String
+        Get
+            Return Path.Combine(ExePath, "mail", "!!!受信箱")
+        End Get
+    End Property
+
+    Private Shared Function Column(ByVal f As frmMain, ByVal c As Integer) As String()
+        Return f.ListView1.Items.Cast(Of ListViewItem).Select(Function(it) it.SubItems(c).Text).ToArray()
+    End Function
+
+    ' ファイル／フォルダの選択画面で OK（開く）を押す
+    Private Shared Sub ClickOk(ByVal dlg As Form)
+        CType(dlg.AcceptButton, Button).PerformClick()
+    End Sub
+
+    ' メールを取り込み済みの受信箱で始める（ファイル > ファイルを開く、フォルダ指定）
+    Private Shared Function StartWithMails(ByVal ParamArray files() As String) As frmMain
+        Dim dir = MakeFiles(files)
+        Dim f = StartFresh()
+        f.FolderBrowserDialog1.SelectedPath = dir
+        OnMessage(DialogResult.Yes)
+        OnDialog(AddressOf ClickOk)
+        OnMessage(DialogResult.OK)
+        f.menuOpen.PerformClick()
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub ImportVmgFilesLandInInbox()
+        Run(Sub()
+                Dim dir = MakeFiles("phone.vmg", Vmg)
+                Dim f = StartFresh()
+                f.OpenFileDialog1.FileName = Path.Combine(dir, "phone.vmg")
+                OnMessage(DialogResult.No)
+                OnDialog(AddressOf ClickOk)
+                OnMessage(DialogResult.OK)
+                f.menuOpen.PerformClick()
+                Dim mails = Directory.GetFiles(Inbox, "*.eml").Select(Function(m) Path.GetFileName(m)).OrderBy(Function(m) m).ToArray()
+                Assert.Equal({"20100305050709.taro@example.jp.eml", "20100306003000.09012345678@mail.example.eml"}, mails)
+                For Each m In mails
+                    Dim lines = File.ReadAllLines(Path.Combine(Inbox, m), Sjis)
+                    Assert.Equal("Message-Id: " & Path.GetFileNameWithoutExtension(m), lines(0))
+                    Assert.Equal("X-vmgViewer-Status: 0", lines(1))
+                Next
+                Assert.Equal(2, File.ReadAllLines(Path.Combine(Inbox, "Folder.idx")).Length)
+                Assert.Equal({"会議", "(No Subject)"}, Column(f, 1))
+                Assert.Equal({"taro@example.jp", "<09012345678>"}, Column(f, 2))
+                Assert.Equal({"Fri, 5 Mar 2010 14:07:09 +0900", "Sat, 6 Mar 2010 09:30:00 +0900"}, Column(f, 4))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ImportEmlFolderDecodesHeadersAndAttachment()
+        Run(Sub()
+                Dim f = StartWithMails("a.eml", MailA, "b.eml", MailB)
+                Assert.Equal({"会議のお知らせ", "お昼ごはん"}, Column(f, 1))
+                Assert.Equal({"山田太郎 <taro@example.jp>", "hanako@example.jp"}, Column(f, 2))
+                Assert.Equal({"写真.jpg", ""}, Column(f, 9))
+                f.ListView1.Items(0).Selected = True
+                Pump()
+                Assert.Equal("写真.jpg", f.ListView2.Items(0).Text)
+                Assert.Contains("明日の会議は十時からです。", Net.WebUtility.HtmlDecode(File.ReadAllText(Path.Combine(ExePath, "html", "html.htm"), Sjis)))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DroppedEmlSameNameGoesToDuplicates()
+        Run(Sub()
+                Dim dir = MakeFiles("a.eml", MailA, "a2.eml", MailA)
+                Dim f = StartFresh()
+                f.TreeView1.SelectedNode = f.TreeView1.Nodes(0).Nodes(0)
+                OnMessage(DialogResult.OK)
+                OnMessage(DialogResult.OK)
+                Dim data As New DataObject(DataFormats.FileDrop, {Path.Combine(dir, "a.eml"), Path.Combine(dir, "a2.eml")})
+                CallPrivate(f, "ListView1_DragDrop", f.ListView1, New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+                Assert.Equal({"会議のお知らせ"}, Column(f, 1))
+                Assert.Single(Directory.GetFiles(Path.Combine(Inbox, "!重複メール"), "*.eml"))
+                Assert.Equal(1, File.ReadAllLines(Path.Combine(Inbox, "!重複メール", "Folder.idx")).Length)
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RebuildAndReindexByDateRewriteFolderIdx()
+        Run(Sub()
+                Dim f = StartWithMails("b.eml", MailB, "a.eml", MailA)
+                ' 読めないファイルを受信箱に置き、索引を空にする
+                File.WriteAllText(Path.Combine(Inbox, "broken.eml"), "not a mail" & vbCrLf)
+                File.WriteAllText(Path.Combine(Inbox, "Folder.idx"), "")
+                OnMessage(DialogResult.OK)
+                f.menuRebuild.PerformClick()
+                Dim errorDir = Path.Combine(ExePath, "error")
+                Assert.True(File.Exists(Path.Combine(errorDir, "broken.eml")))
+                Directory.Delete(errorDir, True)
+                Assert.Equal({"会議のお知らせ", "お昼ごはん"}, Column(f, 1))
+                ' 送信日付で整理: 件名で並べた後、索引を Message-Id（日時）順に作り直す
+                File.WriteAllText(Path.Combine(Inbox, "Folder.idx"), "")
+                OnMessage(DialogResult.Yes)
+                f.menu4Repare.PerformClick()
+                Assert.Equal({"会議のお知らせ", "お昼ごはん"}, Column(f, 1))
+                Assert.Equal(2, File.ReadAllLines(Path.Combine(Inbox, "Folder.idx")).Length)
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SortingRuleMovesMatchingSender()
+        Run(Sub()
+                Dim f = StartWithMails("a.eml", MailA, "b.eml", MailB)
+                Dim work = Path.Combine(ExePath, "mail", "仕事")
+                Directory.CreateDirectory(work)
+                File.WriteAllText(Path.Combine(work, "Folder.idx"), "")
+                File.WriteAllText(Path.Combine(ExePath, "mail", "filter.def"), "仕事" & vbTab & "From" & vbTab & "taro" & vbTab & vbCrLf, Sjis)
+                f.menuFilter.PerformClick()
+                Assert.Equal({"お昼ごはん"}, Column(f, 1))
+                Assert.Equal({"20100305050709.taro@example.jp.eml"}, Directory.GetFiles(work, "*.eml").Select(Function(m) Path.GetFileName(m)).ToArray())
+                Assert.Single(File.ReadAllLines(Path.Combine(work, "Folder.idx")))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SearchFindsBodyWordAndSubjectWord()
+        Run(Sub()
+                Dim f = StartWithMails("a.eml", MailA, "b.eml", MailB)
+                f.menuFind.PerformClick()
+                Dim find = Module1.frm2
+                Dim search = Function(word As String, target As RadioButton) As String()
+                                 find.ComboBox2.Text = word
+                                 target.Checked = True
+                                 find.Button1.PerformClick()
+                                 While find.th.IsAlive
+                                     Application.DoEvents()
+                                 End While
+                                 Return find.ListView1.Items.Cast(Of ListViewItem).Select(Function(it) it.Text).ToArray()
+                             End Function
+                Assert.Equal({"会議のお知らせ"}, search("知らせ", find.RadioButton2))
+                Assert.Empty(search("カフェ", find.RadioButton2))
+                Assert.Equal({"お昼ごはん"}, search("noon", find.RadioButton3))
+                ' 見つけた語は表示で強調される（SearchGene が Replace を使う）
+                f.ListView1.Items(1).Selected = True
+                Pump()
+                Assert.Contains(">noon</span>", File.ReadAllText(Path.Combine(ExePath, "html", "html.htm"), Sjis))
+                find.Close()
+                f.Close()
+            End Sub)
+    End Sub
+
+End Class
