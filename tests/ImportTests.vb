@@ -201,13 +201,26 @@ See you at noon.
                 Dim errorDir = Path.Combine(ExePath, "error")
                 Assert.True(File.Exists(Path.Combine(errorDir, "broken.eml")))
                 Directory.Delete(errorDir, True)
-                Assert.Equal({"会議のお知らせ", "お昼ごはん"}, Column(f, 1))
-                ' 送信日付で整理: 件名で並べた後、索引を Message-Id（日時）順に作り直す
-                File.WriteAllText(Path.Combine(Inbox, "Folder.idx"), "")
+                Assert.Equal(2, File.ReadAllLines(Path.Combine(Inbox, "Folder.idx")).Length)
+                ' 送信日付で整理: 日付順でない索引を Message-Id（送信日時）順に作り直す
+                Dim idx = Path.Combine(Inbox, "Folder.idx")
+                File.WriteAllLines(idx, File.ReadAllLines(idx, Sjis).Reverse(), Sjis)
                 OnMessage(DialogResult.Yes)
                 f.menu4Repare.PerformClick()
                 Assert.Equal({"会議のお知らせ", "お昼ごはん"}, Column(f, 1))
-                Assert.Equal(2, File.ReadAllLines(Path.Combine(Inbox, "Folder.idx")).Length)
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpenFolderListsItsIndex()
+        Run(Sub()
+                Dim f = StartWithMails("a.eml", MailA, "b.eml", MailB)
+                f.TreeView1.SelectedNode = f.TreeView1.Nodes(0).Nodes(1)
+                Assert.Empty(Column(f, 1))
+                f.TreeView1.SelectedNode = f.TreeView1.Nodes(0).Nodes(0)
+                Assert.Equal({"会議のお知らせ", "お昼ごはん"}, Column(f, 1))
+                Assert.Equal({"656", "352"}, Column(f, 5))
                 f.Close()
             End Sub)
     End Sub
