@@ -156,7 +156,7 @@ Partial Public Class frmMain
 		Col1Width = GetSetting(Assembly.GetExecutingAssembly().GetName().Name,
 			"Settings", "Col1Width", "")
 		Col2Width = GetSetting(Assembly.GetExecutingAssembly().GetName().Name,
-			"Settings", "Col2Width", "")
+			"Settings", "Col2Width", CStr(ListView1.Columns(2).Width))
 		Col3Width = GetSetting(Assembly.GetExecutingAssembly().GetName().Name,
 			"Settings", "Col3Width", "")
 		Col4Width = GetSetting(Assembly.GetExecutingAssembly().GetName().Name,
