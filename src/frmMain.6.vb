@@ -148,7 +148,7 @@ Partial Public Class frmMain
 		TreeHeight = GetSetting(Assembly.GetExecutingAssembly().GetName().Name,
 			"Settings", "TreeHeight", "")
 		ListWidth = GetSetting(Assembly.GetExecutingAssembly().GetName().Name,
-			"Settings", "Listwidth", "")
+			"Settings", "ListWidth", "")
 		ListHeight = GetSetting(Assembly.GetExecutingAssembly().GetName().Name,
 			"Settings", "ListHeight", "")
 		Col0Width = GetSetting(Assembly.GetExecutingAssembly().GetName().Name,
