@@ -358,7 +358,7 @@ Partial Public Class frmMain
         End If
 
         '各フォルダのフィルターの木両区畺ｮ寂
-        FilterDefChg(Motopath, ZenpathRev)
+        FilterDefChg(Motopath & "\", ZenpathRev & "\")
 
         ' The node is kept in tmptNode so it can be reselected after its siblings are sorted.
         TreeView1.SelectedNode = Nothing
