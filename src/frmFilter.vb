@@ -169,7 +169,7 @@ Public Class frmFilter
             ChgNode = NodeSelect(ChgStr, TreeView2.Nodes)
             TreeView2.SelectedNode = ChgNode
 
-            stArray = Split(TreeView1.SelectedNode.Text, ": ")
+            stArray = Split(TreeView1.SelectedNode.Text, ":", 2)
             ' ComboBox1 is set before TextBox1 because changing its index refills TextBox1 from
             ' the mail list when FilterNode is set; the rule's own text must be written last.
             Select Case stArray(0)
@@ -182,7 +182,7 @@ Public Class frmFilter
                 Case "X-JPG-FOLDERNO"
                     ComboBox1.SelectedIndex = 3
             End Select
-            TextBox1.Text = stArray(1)
+            TextBox1.Text = Mid(stArray(1), InStr(stArray(1), " ") + 1)
             Button7.Enabled = True
         Else
             Button1.Enabled = True
