@@ -162,7 +162,7 @@ Partial Public Class frmMain
         ' The dragged node is removed from the tree only here, and only when the drop reports
         ' Move.
         If (dde And DragDropEffects.Move) = DragDropEffects.Move Then
-            tvw.Nodes.Remove(CType(e.Item, TreeNode))
+            CType(e.Item, TreeNode).Remove()
         End If
         DragFlg = 0
     End Sub
@@ -210,13 +210,9 @@ Partial Public Class frmMain
         Else
             InFolderName = "新しいフォルダ" & NumAdd
         End If
-        ' Sorting is off while adding. Turning it back on re-sorts the tree with the new node in
-        ' place.
-        TV.Sorted = False
         Dim newNode As TreeNode = TV.SelectedNode.Nodes.Add(InFolderName)
         newNode.Tag = Path.Combine(CStr(TV.SelectedNode.Tag), InFolderName)
         newNode.Expand()
-        TV.Sorted = True
 
         NewDirectory = Path.Combine(CStr(TV.SelectedNode.Tag), InFolderName)
 
