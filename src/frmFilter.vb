@@ -347,7 +347,7 @@ Public Class frmFilter
                     result = Split(ChildNode.Text, ":X ")
                     sw.Write(TmpStr & vbTab & result(0) & vbTab & result(1) & vbTab & "X" & vbCrLf)
                 Else
-                    result = Split(ChildNode.Text, ": ")
+                    result = Split(ChildNode.Text, ": ", 2)
                     sw.Write(TmpStr & vbTab & result(0) & vbTab & result(1) & vbTab & vbCrLf)
                 End If
             Next
