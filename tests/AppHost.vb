@@ -31,9 +31,7 @@ Public Module AppHost
 
     Public Sub Run(ByVal body As Action)
         If worker Is Nothing Then
-            ' The program's settings go to a store of the tests' own, and its files beside the
-            ' exe go beside the test host, which is the exe here.
-            Environment.SetEnvironmentVariable("HOME", Path.Combine(Path.GetTempPath(), "vmgViewer.Tests.home"))
+            ' The program's files beside the exe go beside the test host, which is the exe here.
             Directory.CreateDirectory(Path.Combine(ExePath, "html"))
             File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "html", "html.css"), Path.Combine(ExePath, "html", "html.css"), True)
             worker = New Thread(Sub()
