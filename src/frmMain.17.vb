@@ -14,8 +14,6 @@ Partial Public Class frmMain
         Dim HtmlHead As String
         Dim HtmlTail As String
 
-        HtmlText = System.Net.WebUtility.HtmlEncode(Me.HtmlText)
-
         HtmlText = System.Text.RegularExpressions.Regex.Replace(Me.HtmlText, _
                                     "((s?https?://[-_.!~*'()a-zA-Z0-9;/?:@&=+$,%#]+))", _
                                     "<a href='$1' target='_blank'>$1</a>", _

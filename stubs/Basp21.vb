@@ -68,12 +68,12 @@ Public Class basp21
         Return re.Replace(text, m.Groups(2).Value.Replace("\/", "/"), If(flags.Contains("g"), -1, 1))
     End Function
 
-    ' 保存されたメールの本文（デコード済み）
-    Friend Shared Function BodyText(ByVal path As String) As String
+    ' 保存されたメールの本文（デコード済み）。html は本文が text/html のとき True
+    Friend Shared Function BodyText(ByVal path As String, ByRef html As Boolean) As String
         Dim body As String = Nothing
         Dim text As String = Nothing
         Dim head As List(Of String()) = Parse(Latin1.GetString(File.ReadAllBytes(path)), body)
-        If head IsNot Nothing Then Walk(head, body, text, New List(Of String()))
+        If head IsNot Nothing Then Walk(head, body, text, New List(Of String()), html)
         Return If(text, "")
     End Function
 
@@ -104,7 +104,7 @@ Public Class basp21
     End Function
 
     ' 本文パート（最初の名前の無いテキスト）と添付（{名前, 中身}）を MIME の順に集める
-    Private Shared Sub Walk(ByVal head As List(Of String()), ByVal body As String, ByRef text As String, ByVal files As List(Of String()))
+    Private Shared Sub Walk(ByVal head As List(Of String()), ByVal body As String, ByRef text As String, ByVal files As List(Of String()), Optional ByRef html As Boolean = False)
         Dim ctypeText As String = Value(head, "content-type")
         Dim boundary As String = Param(ctypeText, "boundary")
         If ctypeText.ToLower().StartsWith("multipart/") AndAlso boundary <> "" Then
@@ -114,7 +114,7 @@ Public Class basp21
                 Dim part As String = Regex.Replace(parts(i), "^[^\n]*\n|\r?\n$", "")
                 Dim partBody As String = Nothing
                 Dim partHead As List(Of String()) = Parse(part, partBody)
-                If partHead IsNot Nothing Then Walk(partHead, partBody, text, files)
+                If partHead IsNot Nothing Then Walk(partHead, partBody, text, files, html)
             Next
             Exit Sub
         End If
@@ -125,6 +125,7 @@ Public Class basp21
             files.Add({name, data})
         ElseIf text Is Nothing AndAlso (ctypeText = "" OrElse ctypeText.ToLower().StartsWith("text/")) Then
             text = Charset(Param(ctypeText, "charset")).GetString(Latin1.GetBytes(data))
+            html = ctypeText.ToLower().StartsWith("text/html")
         End If
     End Sub
 

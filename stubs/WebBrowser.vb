@@ -1,7 +1,8 @@
 ' Stand-in for Internet Explorer's WebBrowser ActiveX control (AxSHDocVw.AxWebBrowser, SHDocVw's
 ' command ids and the mshtml document objects), which does not exist on this machine. It is no
 ' renderer: Navigate loads a file as the document (a stored .eml gives its decoded body through
-' the BASP21 replacement), raises DocumentComplete, and the control shows the document's text.
+' the BASP21 replacement: an HTML body as it is, a text body escaped in <pre> as a browser shows
+' it), raises DocumentComplete, and the control shows the document's text.
 ' ExecWB prints nothing.
 Imports System.IO
 Imports System.Text.RegularExpressions
@@ -48,13 +49,16 @@ Namespace AxSHDocVw
 
         Public Sub Navigate(ByVal URL As String)
             Dim html As String = ""
+            Dim isHtml As Boolean = True
             If Path.GetExtension(URL).ToLower() = ".eml" Then
-                html = basp21.BodyText(URL)
+                html = basp21.BodyText(URL, isHtml)
             ElseIf File.Exists(URL) Then
                 html = File.ReadAllText(URL, System.Text.Encoding.GetEncoding(932))
-                Dim m As Match = Regex.Match(html, "<body[^>]*>(.*)</body>", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
-                If m.Success Then html = m.Groups(1).Value
             End If
+            ' テキストの本文は、ブラウザと同じくエスケープした文書になる
+            If Not isHtml Then html = "<pre>" & System.Net.WebUtility.HtmlEncode(html) & "</pre>"
+            Dim m As Match = Regex.Match(html, "<body[^>]*>(.*)</body>", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            If m.Success Then html = m.Groups(1).Value
             _document = New mshtml.DispHTMLDocument(Me, html)
             RaiseEvent DocumentComplete(Me, New DWebBrowserEvents2_DocumentCompleteEvent(Me, URL))
         End Sub

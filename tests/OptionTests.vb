@@ -1,0 +1,41 @@
+Public Class OptionTests
+
+    <Fact>
+    Public Sub OptionsShowFolderSaveForNextStartAndChangeFolder()
+        Run(Sub()
+                Dim f = StartFresh()
+                Dim root = Path.Combine(Path.GetTempPath(), "vmgViewer.Tests.options")
+                Dim newDir = Path.Combine(root, "new mail store folder", "vmg")
+                Directory.CreateDirectory(newDir)
+                Dim shown As String = Nothing
+                Dim changed As String = Nothing
+                OnDialog(Sub(dlg)
+                             Dim o = CType(dlg, frmOption)
+                             shown = o.TextBox1.Text
+                             o.RadioButton2.Checked = True
+                             o.CheckBox6.Checked = True
+                             OnDialog(Sub(b)
+                                          f.FolderBrowserDialog1.SelectedPath = newDir
+                                          b.DialogResult = DialogResult.OK
+                                      End Sub)
+                             o.Button3.PerformClick()
+                             changed = o.TextBox1.Text
+                             OnMessage(DialogResult.OK)
+                             o.Button1.PerformClick()
+                         End Sub)
+                f.menuOption.PerformClick()
+                f.Close()
+                Assert.True(shown.Length < 40 AndAlso shown.EndsWith(Path.GetFileName(ExePath)), shown)
+                ' 40 文字に収まるよう中ほどを省く
+                Assert.Equal(newDir.Substring(0, 32) & ".../vmg", changed)
+                Assert.StartsWith("インフォメーション: メールの保存先が変更されました。", Messages.Last())
+                Dim g = StartMain()
+                Assert.Equal("docomo", optEmoji)
+                Assert.Equal("開く", g.ToolBar1.Buttons(1).Text)
+                Assert.True(Directory.Exists(Path.Combine(newDir, "mail", "!!!受信箱")))
+                g.Close()
+                Directory.Delete(root, True)
+            End Sub)
+    End Sub
+
+End Class

@@ -1,0 +1,197 @@
+Imports System.Drawing
+
+''' <summary>
+''' Reading mail: the list, the header box, the view (browser stand-in), the attachments under it,
+''' paging, body font and printing. The mails are made here and indexed by the program
+''' (ツール > インデックスの再構築).
+''' </summary>
+Public Class ViewTests
+
+    Private Shared ReadOnly Sjis As System.Text.Encoding = System.Text.Encoding.GetEncoding(932)
+
+    ' ドコモの差出人、本文に絵文字（晴れ）と HTML の特殊文字と URL
+    Friend Shared ReadOnly TextMail As String = "From: taro@docomo.ne.jp
+To: me@example.jp
+Subject: =?ISO-2022-JP?B?GyRCQDIkbBsoQg==?=
+Date: Sat, 5 Mar 2010 14:07:09 +0900
+Content-Type: text/plain; charset=Shift_JIS
+
+今日は晴れ" & ChrW(&HE63E) & " a<b & c
+http://example.com/
+"
+
+    ' HTML の本文が cid: で画像を指し、添付は画像とテキストの2つ
+    Friend Const PhotoMail As String = "From: hanako@example.jp
+To: me@example.jp
+Subject: photo
+Date: Sun, 6 Mar 2010 09:00:00 +0900
+Content-Type: multipart/related; boundary=""b1""
+
+--b1
+Content-Type: text/html; charset=Shift_JIS
+
+<p>写真です</p><img src=""cid:p1@x"">
+--b1
+Content-Type: image/jpeg; name=""photo.jpg""
+Content-Transfer-Encoding: base64
+Content-ID: <p1@x>
+
+/9j/4AAQ
+--b1
+Content-Type: text/plain; name=""memo.txt""
+Content-Disposition: attachment; filename=""memo.txt""
+
+memo
+--b1--
+"
+
+    ' 受信箱にメールを置き、インデックスを再構築して受信箱を開く
+    Friend Shared Function StartWithMails(ByVal ParamArray mails() As String) As frmMain
+        ResetStore()
+        SaveSetting("vmgViewer", "Settings", "Col2Width", "120")
+        Dim f = StartMain()
+        For i = 0 To mails.Length - 1
+            File.WriteAllText(Path.Combine(ExePath, "mail", "!!!受信箱", "m" & i & "@test.eml"), ("Message-Id: m" & i & "@test" & vbLf & mails(i)).Replace(vbLf, vbCrLf), Sjis)
+        Next
+        f.menuRebuild.PerformClick()
+        f.TreeView1.SelectedNode = f.TreeView1.Nodes(0).Nodes(0)
+        Pump()
+        Return f
+    End Function
+
+    ' 一覧の i 番目のメールだけを選ぶ
+    Private Shared Sub ShowMail(ByVal f As frmMain, ByVal i As Integer)
+        f.ListView1.SelectedItems.Clear()
+        f.ListView1.Items(i).Selected = True
+        Pump()
+    End Sub
+
+    Private Shared Function HtmlFile() As String
+        Return File.ReadAllText(Path.Combine(ExePath, "html", "html.htm"), Sjis)
+    End Function
+
+    Private Shared Function ViewText(ByVal f As frmMain) As String
+        Return f.AxWebBrowser1.Controls(0).Text
+    End Function
+
+    Private Shared Sub Toolbar(ByVal f As frmMain, ByVal i As Integer)
+        CallPrivate(f, "ToolBar1_ButtonClick", f.ToolBar1, New ToolBarButtonClickEventArgs(f.ToolBar1.Buttons(i)))
+    End Sub
+
+    <Fact>
+    Public Sub ReadMailShowsHeaderBodyEmojiAndCidImage()
+        Run(Sub()
+                Dim f = StartWithMails(TextMail, PhotoMail)
+                ShowMail(f, 0)
+                Assert.Contains("差出人: taro@docomo.ne.jp    宛先: me@example.jp", f.RichTextBox2.Text)
+                Assert.Contains("件名: 晴れ    日時: Sat, 5 Mar 2010 14:07:09 +0900", f.RichTextBox2.Text)
+                Dim html = HtmlFile()
+                Assert.Contains("今日は晴れ<img src='" & Path.Combine(ExePath, "html") & "\images\f89f.gif'> a&lt;b &amp; c", html)
+                Assert.Contains("<a href='http://example.com/' target='_blank'>http://example.com/</a>", html)
+                Assert.Contains("今日は晴れ a<b & c", ViewText(f))
+                ShowMail(f, 1)
+                Assert.Equal({"photo.jpg", "memo.txt"}, f.ListView2.Items.Cast(Of ListViewItem).Select(Function(it) it.Text).ToArray())
+                Assert.Contains("<p>写真です</p><img src=""" & Path.Combine(ExePath, "mail", "attach", "temp", "photo.jpg") & """>", HtmlFile())
+                Assert.Contains("写真です", ViewText(f))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NextPreviousAndSpacePaging()
+        Run(Sub()
+                Dim longMail = "From: jiro@example.jp" & vbLf & "Subject: long" & vbLf & vbLf & String.Join(vbLf, Enumerable.Range(1, 80).Select(Function(n) "line " & n)) & vbLf
+                Dim f = StartWithMails(longMail, TextMail)
+                ShowMail(f, 0)
+                Toolbar(f, 9)
+                Assert.Equal(1, f.ListView1.SelectedIndices(0))
+                Assert.Contains("件名: 晴れ", f.RichTextBox2.Text)
+                Toolbar(f, 8)
+                Assert.Equal(0, f.ListView1.SelectedIndices(0))
+                Assert.Contains("line 80", ViewText(f))
+                Dim space = Sub() CallPrivate(f, "frmMain_KeyPress", f, New KeyPressEventArgs(" "c))
+                space()
+                Assert.Equal(0, f.ListView1.SelectedIndices(0))
+                Assert.True(CType(f.AxWebBrowser1.Document, mshtml.DispHTMLDocument).body.scrollTop > 0)
+                For i = 1 To 20
+                    If f.ListView1.SelectedIndices(0) = 1 Then Exit For
+                    space()
+                Next
+                Assert.Equal(1, f.ListView1.SelectedIndices(0))
+                Assert.Contains("今日は晴れ", ViewText(f))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BodyFontRewritesCssAndReloadsView()
+        Run(Sub()
+                Dim f = StartWithMails(TextMail)
+                ShowMail(f, 0)
+                Dim before = f.AxWebBrowser1.Document
+                OnDialog(Sub(dlg)
+                             f.FontDialog1.Font = New Font(FontFamily.GenericSerif, 14, FontStyle.Bold)
+                             dlg.DialogResult = DialogResult.OK
+                         End Sub)
+                Toolbar(f, 16)
+                Dim css = File.ReadAllText(Path.Combine(ExePath, "html", "html.css"), Sjis)
+                Assert.Contains("font-size: 14pt;" & vbCrLf & "font-family: '" & FontFamily.GenericSerif.Name & "';" & vbCrLf & "font-weight: bold;", css)
+                Assert.NotSame(before, f.AxWebBrowser1.Document)
+                Assert.Contains("今日は晴れ", ViewText(f))
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PrintPreviewAndPageSetupSayNoPrinter()
+        Run(Sub()
+                Dim f = StartFresh()
+                For Each item In {f.menuPrint, f.menuPreview, f.menuSetting}
+                    OnMessage(DialogResult.OK)
+                    item.PerformClick()
+                Next
+                Assert.Equal(Enumerable.Repeat("エラー: プリンターがインストールされていません", 3), Messages)
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AttachmentsListedWithIconsOpenedAndSaved()
+        Run(Sub()
+                Dim f = StartWithMails(PhotoMail)
+                ShowMail(f, 0)
+                Assert.Equal({0, 1}, f.ListView2.Items.Cast(Of ListViewItem).Select(Function(it) it.ImageIndex).ToArray())
+                Assert.Equal(2, f.ImageList2.Images.Count)
+                Dim temp = Path.Combine(ExePath, "mail", "attach", "temp")
+                ' 開く: デスクトップの開くコマンド（xdg-open）に渡る。ここでは記録するだけのもの
+                Dim dir = Path.Combine(Path.GetTempPath(), "vmgViewer.Tests.attach")
+                If Directory.Exists(dir) Then Directory.Delete(dir, True)
+                Directory.CreateDirectory(dir)
+                Dim opened = Path.Combine(dir, "opened")
+                File.WriteAllText(Path.Combine(dir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > """ & opened & """" & vbLf)
+                Process.Start("chmod", "+x """ & Path.Combine(dir, "xdg-open") & """").WaitForExit()
+                Dim oldPath = Environment.GetEnvironmentVariable("PATH")
+                Environment.SetEnvironmentVariable("PATH", dir & ":" & oldPath)
+                f.ListView2.Items(1).Selected = True
+                f.MenuItem10.PerformClick()
+                For i = 1 To 50
+                    If File.Exists(opened) AndAlso File.ReadAllText(opened) <> "" Then Exit For
+                    Threading.Thread.Sleep(100)
+                Next
+                Environment.SetEnvironmentVariable("PATH", oldPath)
+                Assert.Equal(Path.Combine(temp, "memo.txt"), File.ReadAllText(opened).Trim())
+                ' 名前を付けて保存
+                f.ListView2.Items(1).Selected = False
+                f.ListView2.Items(0).Selected = True
+                Dim target = Path.Combine(dir, "saved.jpg")
+                OnDialog(Sub(dlg)
+                             f.SaveFileDialog1.FileName = target
+                             dlg.DialogResult = DialogResult.OK
+                         End Sub)
+                f.MenuItem11.PerformClick()
+                Assert.Equal(File.ReadAllBytes(Path.Combine(temp, "photo.jpg")), File.ReadAllBytes(target))
+                f.Close()
+            End Sub)
+    End Sub
+
+End Class
