@@ -18,17 +18,22 @@ Public Class OptionTests
                                           f.FolderBrowserDialog1.SelectedPath = newDir
                                           b.DialogResult = DialogResult.OK
                                       End Sub)
-                             o.Button3.PerformClick()
-                             changed = o.TextBox1.Text
                              OnMessage(DialogResult.OK)
-                             o.Button1.PerformClick()
+                             ' 変更と O.K は、次の画面に答えられるようこの応答の後で押す
+                             o.BeginInvoke(Sub()
+                                               o.Button3.PerformClick()
+                                               changed = o.TextBox1.Text
+                                               o.Button1.PerformClick()
+                                           End Sub)
                          End Sub)
                 f.menuOption.PerformClick()
                 f.Close()
+                Pump()
                 Assert.True(shown.Length < 40 AndAlso shown.EndsWith(Path.GetFileName(ExePath)), shown)
                 ' 40 文字に収まるよう中ほどを省く
                 Assert.Equal(newDir.Substring(0, 32) & ".../vmg", changed)
                 Assert.StartsWith("インフォメーション: メールの保存先が変更されました。", Messages.Last())
+                Assert.Equal({"docomo", "1", newDir}, {"EmojiType", "ToolbarType", "MailPath"}.Select(Function(k) GetSetting("vmgViewer", "Option", k)))
                 Dim g = StartMain()
                 Assert.Equal("docomo", optEmoji)
                 Assert.Equal("開く", g.ToolBar1.Buttons(1).Text)

@@ -9,12 +9,13 @@ Public Class ViewTests
 
     Private Shared ReadOnly Sjis As System.Text.Encoding = System.Text.Encoding.GetEncoding(932)
 
-    ' ドコモの差出人、本文に絵文字（晴れ）と HTML の特殊文字と URL
+    ' ドコモの差出人、本文に絵文字（晴れ）と HTML の特殊文字と URL。Mono の 932 は絵文字の
+    ' バイトを読めないので、メールは UTF-8 で書く
     Friend Shared ReadOnly TextMail As String = "From: taro@docomo.ne.jp
 To: me@example.jp
 Subject: =?ISO-2022-JP?B?GyRCQDIkbBsoQg==?=
 Date: Sat, 5 Mar 2010 14:07:09 +0900
-Content-Type: text/plain; charset=Shift_JIS
+Content-Type: text/plain; charset=UTF-8
 
 今日は晴れ" & ChrW(&HE63E) & " a<b & c
 http://example.com/
@@ -28,7 +29,7 @@ Date: Sun, 6 Mar 2010 09:00:00 +0900
 Content-Type: multipart/related; boundary=""b1""
 
 --b1
-Content-Type: text/html; charset=Shift_JIS
+Content-Type: text/html; charset=UTF-8
 
 <p>写真です</p><img src=""cid:p1@x"">
 --b1
@@ -51,7 +52,7 @@ memo
         SaveSetting("vmgViewer", "Settings", "Col2Width", "120")
         Dim f = StartMain()
         For i = 0 To mails.Length - 1
-            File.WriteAllText(Path.Combine(ExePath, "mail", "!!!受信箱", "m" & i & "@test.eml"), ("Message-Id: m" & i & "@test" & vbLf & mails(i)).Replace(vbLf, vbCrLf), Sjis)
+            File.WriteAllText(Path.Combine(ExePath, "mail", "!!!受信箱", "m" & i & "@test.eml"), ("Message-Id: m" & i & "@test" & vbLf & mails(i)).Replace(vbLf, vbCrLf))
         Next
         f.menuRebuild.PerformClick()
         f.TreeView1.SelectedNode = f.TreeView1.Nodes(0).Nodes(0)
@@ -183,13 +184,10 @@ memo
                 ' 名前を付けて保存
                 f.ListView2.Items(1).Selected = False
                 f.ListView2.Items(0).Selected = True
-                Dim target = Path.Combine(dir, "saved.jpg")
-                OnDialog(Sub(dlg)
-                             f.SaveFileDialog1.FileName = target
-                             dlg.DialogResult = DialogResult.OK
-                         End Sub)
+                f.SaveFileDialog1.InitialDirectory = dir
+                OnDialog(Sub(dlg) CType(dlg.AcceptButton, Button).PerformClick())
                 f.MenuItem11.PerformClick()
-                Assert.Equal(File.ReadAllBytes(Path.Combine(temp, "photo.jpg")), File.ReadAllBytes(target))
+                Assert.Equal(File.ReadAllBytes(Path.Combine(temp, "photo.jpg")), File.ReadAllBytes(Path.Combine(dir, "photo.jpg")))
                 f.Close()
             End Sub)
     End Sub
