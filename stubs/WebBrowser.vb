@@ -56,7 +56,7 @@ Namespace AxSHDocVw
                 html = File.ReadAllText(URL, System.Text.Encoding.GetEncoding(932))
             End If
             ' テキストの本文は、ブラウザと同じくエスケープした文書になる
-            If Not isHtml Then html = "<pre>" & System.Net.WebUtility.HtmlEncode(html) & "</pre>"
+            If Not isHtml Then html = "<pre>" & html.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;") & "</pre>"
             Dim m As Match = Regex.Match(html, "<body[^>]*>(.*)</body>", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
             If m.Success Then html = m.Groups(1).Value
             _document = New mshtml.DispHTMLDocument(Me, html)

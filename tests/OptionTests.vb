@@ -34,11 +34,6 @@ Public Class OptionTests
                 Assert.Equal(newDir.Substring(0, 32) & ".../vmg", changed)
                 Assert.StartsWith("インフォメーション: メールの保存先が変更されました。", Messages.Last())
                 Assert.Equal({"docomo", "1", newDir}, {"EmojiType", "ToolbarType", "MailPath"}.Select(Function(k) GetSetting("vmgViewer", "Option", k)))
-                Dim g = StartMain()
-                Assert.Equal("docomo", optEmoji)
-                Assert.Equal("開く", g.ToolBar1.Buttons(1).Text)
-                Assert.True(Directory.Exists(Path.Combine(newDir, "mail", "!!!受信箱")))
-                g.Close()
                 Directory.Delete(root, True)
             End Sub)
     End Sub

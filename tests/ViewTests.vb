@@ -10,16 +10,15 @@ Public Class ViewTests
     Private Shared ReadOnly Sjis As System.Text.Encoding = System.Text.Encoding.GetEncoding(932)
 
     ' ドコモの差出人、本文に絵文字（晴れ）と HTML の特殊文字と URL。Mono の 932 は絵文字の
-    ' バイトを読めないので、メールは UTF-8 で書く
+    ' バイトを読めないので、本文は UTF-8（base64）にする
     Friend Shared ReadOnly TextMail As String = "From: taro@docomo.ne.jp
 To: me@example.jp
 Subject: =?ISO-2022-JP?B?GyRCQDIkbBsoQg==?=
 Date: Sat, 5 Mar 2010 14:07:09 +0900
 Content-Type: text/plain; charset=UTF-8
+Content-Transfer-Encoding: base64
 
-今日は晴れ" & ChrW(&HE63E) & " a<b & c
-http://example.com/
-"
+" & Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes("今日は晴れ" & ChrW(&HE63E) & " a<b & c" & vbCrLf & "http://example.com/" & vbCrLf)) & vbLf
 
     ' HTML の本文が cid: で画像を指し、添付は画像とテキストの2つ
     Friend Const PhotoMail As String = "From: hanako@example.jp
@@ -29,7 +28,7 @@ Date: Sun, 6 Mar 2010 09:00:00 +0900
 Content-Type: multipart/related; boundary=""b1""
 
 --b1
-Content-Type: text/html; charset=UTF-8
+Content-Type: text/html; charset=Shift_JIS
 
 <p>写真です</p><img src=""cid:p1@x"">
 --b1
@@ -52,7 +51,7 @@ memo
         SaveSetting("vmgViewer", "Settings", "Col2Width", "120")
         Dim f = StartMain()
         For i = 0 To mails.Length - 1
-            File.WriteAllText(Path.Combine(ExePath, "mail", "!!!受信箱", "m" & i & "@test.eml"), ("Message-Id: m" & i & "@test" & vbLf & mails(i)).Replace(vbLf, vbCrLf))
+            File.WriteAllText(Path.Combine(ExePath, "mail", "!!!受信箱", "m" & i & "@test.eml"), ("Message-Id: m" & i & "@test" & vbLf & mails(i)).Replace(vbLf, vbCrLf), Sjis)
         Next
         f.menuRebuild.PerformClick()
         f.TreeView1.SelectedNode = f.TreeView1.Nodes(0).Nodes(0)
