@@ -715,7 +715,7 @@ Namus:
 		Me.AxWebBrowser2.Navigate(HtmlFile)
 
 		'本文表示を空にする
-		Me.RichTextBox2.Text = "差出人:                宛先: " & vbCr
+		Me.RichTextBox2.Text = "差出人:                宛先: " & vbCrLf
 		Me.RichTextBox2.Text += "件名:                   日時: "
 
 		'アドレス帳リスト表示を削除
