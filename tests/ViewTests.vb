@@ -47,9 +47,7 @@ memo
 
     ' 受信箱にメールを置き、インデックスを再構築して受信箱を開く
     Friend Shared Function StartWithMails(ByVal ParamArray mails() As String) As frmMain
-        ResetStore()
-        SaveSetting("vmgViewer", "Settings", "Col2Width", "120")
-        Dim f = StartMain()
+        Dim f = StartFresh()
         For i = 0 To mails.Length - 1
             File.WriteAllText(Path.Combine(ExePath, "mail", "!!!受信箱", "m" & i & "@test.eml"), ("Message-Id: m" & i & "@test" & vbLf & mails(i)).Replace(vbLf, vbCrLf), Sjis)
         Next
