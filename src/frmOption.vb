@@ -327,7 +327,7 @@ Public Class frmOption
             optVmgType = "0"
         End If
         SaveSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
-                    "Option", "vmgType", optVmgType)
+                    "Option", "VmgType", optVmgType)
 
         '起動時にパスワード入力する
         Dim securityBuf As String
