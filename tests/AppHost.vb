@@ -131,6 +131,11 @@ Public Module AppHost
         Return CStr(field.GetValue(f))
     End Function
 
+    ''' <summary>Clicks toolbar button i of the main window.</summary>
+    Public Sub ClickToolbar(ByVal f As frmMain, ByVal i As Integer)
+        CallPrivate(f, "ToolBar1_ButtonClick", f.ToolBar1, New ToolBarButtonClickEventArgs(f.ToolBar1.Buttons(i)))
+    End Sub
+
     ''' <summary>Calls a private member of a form, as its event would.</summary>
     Public Function CallPrivate(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
         Dim m = target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)

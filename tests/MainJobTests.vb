@@ -53,10 +53,6 @@ Public Class MainJobTests
         CallPrivate(f, "ListView1_KeyUp", f.ListView1, New KeyEventArgs(Keys.ControlKey))
     End Sub
 
-    Private Shared Sub Tool(ByVal f As frmMain, ByVal index As Integer)
-        CallPrivate(f, "ToolBar1_ButtonClick", f.ToolBar1, New ToolBarButtonClickEventArgs(f.ToolBar1.Buttons(index)))
-    End Sub
-
     ' Mono's file dialog: the name typed in, the type picked, then Save (or Open) pressed.
     Private Shared Sub FileDialog(ByVal file As String, ByVal kind As Integer)
         OnDialog(Sub(dlg)
@@ -140,7 +136,7 @@ Public Class MainJobTests
                 f.TreeView1.SelectedNode = Node(f, "受信箱")
                 Dim d = OutDir()
                 FileDialog(Path.Combine(d, "box"), 1)
-                Tool(f, 2)
+                ClickToolbar(f, 2)
                 Dim vmg = File.ReadAllText(Path.Combine(d, "box.vmg"), Sjis)
                 Assert.Equal(2, Split(vmg, "BEGIN:VMSG").Length - 1)
                 Assert.Equal(2, Split(vmg, "X-IRMC-BOX:INBOX").Length - 1)
@@ -172,7 +168,7 @@ Public Class MainJobTests
                 Seed(Path.Combine("!!!受信箱", "仕事"), "b@x.example")
                 Dim d = OutDir()
                 FileDialog(Path.Combine(d, "all"), 1)
-                Tool(f, 3)
+                ClickToolbar(f, 3)
                 Dim vmg = File.ReadAllText(Path.Combine(d, "all.vmg"), Sjis)
                 Assert.Equal(2, Split(vmg, "X-IRMC-BOX:INBOX").Length - 1)
                 Assert.Contains("X-IRMC-BOX:SENTBOX", vmg)
@@ -244,7 +240,7 @@ Public Class MainJobTests
                 f.TreeView1.SelectedNode = Node(f, "ごみ箱")
                 Assert.Equal({"b@x.example"}, Listed(f))
                 Pick(f, "b@x.example")
-                Tool(f, 13)
+                ClickToolbar(f, 13)
                 Assert.Empty(Listed(f))
                 Assert.Empty(Directory.GetFiles(Path.Combine(Store, "!!ごみ箱"), "*.eml"))
                 Assert.Empty(Lines("!!ごみ箱", "Folder.idx"))
@@ -507,7 +503,7 @@ Public Class MainJobTests
                 Assert.Equal("開く", f.ToolBar1.Buttons(1).Text)
                 Dim tree = f.TreeView1.Size
                 f.ToolBarButton21.Pushed = True
-                Tool(f, 21)
+                ClickToolbar(f, 21)
                 Assert.Equal(0, f.TreeView1.Width)
                 f.Close()
 
@@ -521,9 +517,9 @@ Public Class MainJobTests
                 g.MenuItem2.PerformClick()
                 Assert.Equal("", g.ToolBar1.Buttons(1).Text)
                 g.ToolBarButton21.Pushed = True
-                Tool(g, 21)
+                ClickToolbar(g, 21)
                 g.ToolBarButton21.Pushed = False
-                Tool(g, 21)
+                ClickToolbar(g, 21)
                 Assert.Equal(tree.Width, g.TreeView1.Width)
                 g.Close()
                 Assert.Equal("0", GetSetting("vmgViewer", "Option", "ToolbarType", ""))

@@ -72,10 +72,6 @@ memo
         Return f.AxWebBrowser1.Controls(0).Text
     End Function
 
-    Private Shared Sub Toolbar(ByVal f As frmMain, ByVal i As Integer)
-        CallPrivate(f, "ToolBar1_ButtonClick", f.ToolBar1, New ToolBarButtonClickEventArgs(f.ToolBar1.Buttons(i)))
-    End Sub
-
     <Fact>
     Public Sub ReadMailShowsHeaderBodyEmojiAndCidImage()
         Run(Sub()
@@ -101,10 +97,10 @@ memo
                 Dim longMail = "From: jiro@example.jp" & vbLf & "Subject: long" & vbLf & vbLf & String.Join(vbLf, Enumerable.Range(1, 80).Select(Function(n) "line " & n)) & vbLf
                 Dim f = StartWithMails(longMail, TextMail)
                 ShowMail(f, 0)
-                Toolbar(f, 9)
+                ClickToolbar(f, 9)
                 Assert.Equal(1, f.ListView1.SelectedIndices(0))
                 Assert.Contains("件名: 晴れ", f.RichTextBox2.Text)
-                Toolbar(f, 8)
+                ClickToolbar(f, 8)
                 Assert.Equal(0, f.ListView1.SelectedIndices(0))
                 Assert.Contains("line 80", ViewText(f))
                 Dim space = Sub() CallPrivate(f, "frmMain_KeyPress", f, New KeyPressEventArgs(" "c))
@@ -131,7 +127,7 @@ memo
                              f.FontDialog1.Font = New Font(FontFamily.GenericSerif, 14, FontStyle.Bold)
                              dlg.DialogResult = DialogResult.OK
                          End Sub)
-                Toolbar(f, 16)
+                ClickToolbar(f, 16)
                 Dim css = File.ReadAllText(Path.Combine(ExePath, "html", "html.css"), Sjis)
                 Assert.Contains("font-size: 14pt;" & vbCrLf & "font-family: '" & FontFamily.GenericSerif.Name & "';" & vbCrLf & "font-weight: bold;", css)
                 Assert.NotSame(before, f.AxWebBrowser1.Document)
