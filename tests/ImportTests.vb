@@ -120,17 +120,36 @@ See you at noon.
         CType(dlg.AcceptButton, Button).PerformClick()
     End Sub
 
-    ' メールを取り込み済みの受信箱で始める（ファイル > ファイルを開く、フォルダ指定）
-    Private Shared Function StartWithMails(ByVal ParamArray files() As String) As frmMain
-        Dim dir = MakeFiles(files)
-        Dim f = StartFresh()
-        f.FolderBrowserDialog1.SelectedPath = dir
+    ' メールを取り込む（ファイル > ファイルを開く、フォルダ指定）
+    Private Shared Sub ImportFolder(ByVal f As frmMain, ByVal ParamArray files() As String)
+        f.FolderBrowserDialog1.SelectedPath = MakeFiles(files)
         OnMessage(DialogResult.Yes)
         OnDialog(AddressOf ClickOk)
         OnMessage(DialogResult.OK)
         f.menuOpen.PerformClick()
+    End Sub
+
+    ' メールを取り込み済みの受信箱で始める
+    Private Shared Function StartWithMails(ByVal ParamArray files() As String) As frmMain
+        Dim f = StartFresh()
+        ImportFolder(f, files)
         Return f
     End Function
+
+    ' 振り分けルール「From に taro を含むものは 仕事 へ」を置き、その振り分け先を返す
+    Private Shared Function WorkRule() As String
+        Dim work = Path.Combine(ExePath, "mail", "仕事")
+        Directory.CreateDirectory(work)
+        File.WriteAllText(Path.Combine(work, "Folder.idx"), "")
+        File.WriteAllText(Path.Combine(ExePath, "mail", "filter.def"), "仕事" & vbTab & "From" & vbTab & "taro" & vbTab & vbCrLf, Sjis)
+        Return work
+    End Function
+
+    Private Shared Sub AssertTaroMovedTo(ByVal f As frmMain, ByVal work As String)
+        Assert.Equal({"お昼ごはん"}, Column(f, 1))
+        Assert.Equal({"20100305050709.taro@example.jp.eml"}, Directory.GetFiles(work, "*.eml").Select(Function(m) Path.GetFileName(m)).ToArray())
+        Assert.Single(File.ReadAllLines(Path.Combine(work, "Folder.idx")))
+    End Sub
 
     <Fact>
     Public Sub ImportVmgFilesLandInInbox()
@@ -229,14 +248,35 @@ See you at noon.
     Public Sub SortingRuleMovesMatchingSender()
         Run(Sub()
                 Dim f = StartWithMails("a.eml", MailA, "b.eml", MailB)
-                Dim work = Path.Combine(ExePath, "mail", "仕事")
-                Directory.CreateDirectory(work)
-                File.WriteAllText(Path.Combine(work, "Folder.idx"), "")
-                File.WriteAllText(Path.Combine(ExePath, "mail", "filter.def"), "仕事" & vbTab & "From" & vbTab & "taro" & vbTab & vbCrLf, Sjis)
+                Dim work = WorkRule()
                 f.menuFilter.PerformClick()
-                Assert.Equal({"お昼ごはん"}, Column(f, 1))
-                Assert.Equal({"20100305050709.taro@example.jp.eml"}, Directory.GetFiles(work, "*.eml").Select(Function(m) Path.GetFileName(m)).ToArray())
-                Assert.Single(File.ReadAllLines(Path.Combine(work, "Folder.idx")))
+                AssertTaroMovedTo(f, work)
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AutoFilterSortsAfterImport()
+        Run(Sub()
+                ResetStore()
+                SaveSetting("vmgViewer", "Option", "AutoFilter", "1")
+                Dim f = StartMain()
+                Dim work = WorkRule()
+                ImportFolder(f, "a.eml", MailA, "b.eml", MailB)
+                AssertTaroMovedTo(f, work)
+                f.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TrialImportStopsAtFiftyMails()
+        Run(Sub()
+                ' 51 通の SMS（1 分ずつ違う日時）を 1 つの .vmg に
+                Dim sms = Vmg.Substring(Vmg.LastIndexOf("BEGIN:VMSG"))
+                Dim f = StartWithMails("many.vmg", String.Concat(Enumerable.Range(0, 51).Select(Function(n) sms.Replace("09:30:00", "10:" & n.ToString("00") & ":00"))))
+                Assert.Equal(50, Directory.GetFiles(Inbox, "*.eml").Length)
+                Assert.Equal(50, File.ReadAllLines(Path.Combine(Inbox, "Folder.idx")).Length)
+                Assert.Contains(Messages, Function(m) m.StartsWith("通知: 試用版のため読み込みは最初の50件のみとなります。"))
                 f.Close()
             End Sub)
     End Sub
