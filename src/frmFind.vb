@@ -492,7 +492,7 @@ Public Class frmFind
                 'NamaのいらないKeyを取り除く
                 subject = coreData(0)
                 ' Example: "Subject: Hello" loses the key, then its first space, leaving "Hello".
-                subject = Replace(subject, "Subject:", "", 1, 8)
+                subject = Replace(subject, "Subject:", "", 1, 8, CompareMethod.Text)
                 subject = Replace(subject, " ", "", 1, 1)
                 If Len(subject) = 0 Then
                     subject = "(No Subject)"

@@ -92,6 +92,9 @@ Content-Transfer-Encoding: quoted-printable
 See you at noon.
 "
 
+    ' Vmg の 2 通目（SMS）だけ
+    Private Shared ReadOnly Sms As String = Vmg.Substring(Vmg.LastIndexOf("BEGIN:VMSG"))
+
     Private Shared ReadOnly Sjis As Text.Encoding = Text.Encoding.GetEncoding(932)
 
     ' 入力ファイルを一時フォルダに作る（名前, 中身, 名前, 中身, ...）
@@ -272,8 +275,7 @@ See you at noon.
     Public Sub TrialImportStopsAtFiftyMails()
         Run(Sub()
                 ' 51 通の SMS（1 分ずつ違う日時）を 1 つの .vmg に
-                Dim sms = Vmg.Substring(Vmg.LastIndexOf("BEGIN:VMSG"))
-                Dim f = StartWithMails("many.vmg", String.Concat(Enumerable.Range(0, 51).Select(Function(n) sms.Replace("09:30:00", "10:" & n.ToString("00") & ":00"))))
+                Dim f = StartWithMails("many.vmg", String.Concat(Enumerable.Range(0, 51).Select(Function(n) Sms.Replace("09:30:00", "10:" & n.ToString("00") & ":00"))))
                 Assert.Equal(50, Directory.GetFiles(Inbox, "*.eml").Length)
                 Assert.Equal(50, File.ReadAllLines(Path.Combine(Inbox, "Folder.idx")).Length)
                 Assert.Contains(Messages, Function(m) m.StartsWith("通知: 試用版のため読み込みは最初の50件のみとなります。"))
@@ -284,7 +286,7 @@ See you at noon.
     <Fact>
     Public Sub SearchFindsBodyWordAndSubjectWord()
         Run(Sub()
-                Dim f = StartWithMails("a.eml", MailA, "b.eml", MailB)
+                Dim f = StartWithMails("a.eml", MailA, "b.eml", MailB, "sms.vmg", Sms)
                 f.menuFind.PerformClick()
                 Dim find = Module1.frm2
                 Dim search = Function(word As String, target As RadioButton) As String()
@@ -298,9 +300,11 @@ See you at noon.
                              End Function
                 Assert.Equal({"会議のお知らせ"}, search("知らせ", find.RadioButton2))
                 Assert.Empty(search("カフェ", find.RadioButton2))
+                ' 件名のない SMS
+                Assert.Equal({"(No Subject)"}, search("着き", find.RadioButton3))
                 Assert.Equal({"お昼ごはん"}, search("noon", find.RadioButton3))
                 ' 見つけた語は表示で強調される（SearchGene が Replace を使う）
-                f.ListView1.Items(1).Selected = True
+                f.ListView1.Items(2).Selected = True
                 Pump()
                 Assert.Contains(">noon</span>", File.ReadAllText(Path.Combine(ExePath, "html", "html.htm"), Sjis))
                 find.Close()
