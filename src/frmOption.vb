@@ -128,9 +128,9 @@ Public Class frmOption
         '起動時にパスワードを入力する
         optSecurity = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                                 "Option", "Security", "")
-        ' The registry is read again here rather than trusting optSecurity. An empty value means
-        ' no password.
-        If optSecurity = "" Then
+        ' The registry is read again here rather than trusting optSecurity. Any value but "on"
+        ' (empty, or "off" as O.K saves it) means no password.
+        If optSecurity <> "on" Then
             optSecurity = "off"
             optSecPass = ""
         Else

@@ -14,6 +14,7 @@ Public Class OptionTests
                              shown = o.TextBox1.Text
                              o.RadioButton2.Checked = True
                              o.CheckBox6.Checked = True
+                             o.CheckBox1.Checked = True
                              OnDialog(Sub(b)
                                           f.FolderBrowserDialog1.SelectedPath = newDir
                                           b.DialogResult = DialogResult.OK
@@ -27,13 +28,16 @@ Public Class OptionTests
                                            End Sub)
                          End Sub)
                 f.menuOption.PerformClick()
+                ' O.K が Security "off" を保存した後も開き直せる
+                OnDialog(Sub(dlg) dlg.DialogResult = DialogResult.Cancel)
+                f.menuOption.PerformClick()
                 f.Close()
                 Pump()
                 Assert.True(shown.Length < 40 AndAlso shown.EndsWith(Path.GetFileName(ExePath)), shown)
                 ' 40 文字に収まるよう中ほどを省く
                 Assert.Equal(newDir.Substring(0, 32) & ".../vmg", changed)
-                Assert.StartsWith("インフォメーション: メールの保存先が変更されました。", Messages.Last())
-                Assert.Equal({"docomo", "1", newDir}, {"EmojiType", "ToolbarType", "MailPath"}.Select(Function(k) GetSetting("vmgViewer", "Option", k)))
+                Assert.Contains(Messages, Function(m) m.StartsWith("インフォメーション: メールの保存先が変更されました。"))
+                Assert.Equal({"docomo", "1", "1", newDir}, {"EmojiType", "ToolbarType", "VmgType", "MailPath"}.Select(Function(k) GetSetting("vmgViewer", "Option", k)))
                 Directory.Delete(root, True)
             End Sub)
     End Sub
