@@ -50,9 +50,9 @@ Public Class frmFilter
             result = Split(TmpStr, vbTab)
             ' The file keeps the real directory names with their "!" prefixes while the tree shows
             ' them bare; these mappings must stay the inverse of those in Button2_Click.
-            result(0) = Replace(result(0), "!!!受信箱", "受信箱")
-            result(0) = Replace(result(0), "!!!送信箱", "送信箱")
-            result(0) = Replace(result(0), "!!ごみ箱", "ごみ箱")
+            result(0) = System.Text.RegularExpressions.Regex.Replace(result(0), "^!!!受信箱", "受信箱")
+            result(0) = System.Text.RegularExpressions.Regex.Replace(result(0), "^!!!送信箱", "送信箱")
+            result(0) = System.Text.RegularExpressions.Regex.Replace(result(0), "^!!ごみ箱", "ごみ箱")
             CompareNode = TreeView1.Nodes(0)
             BaseNode = CompareNode
             chkflag = False
@@ -334,9 +334,9 @@ Public Class frmFilter
                 TmpStr = CompareNode.Text
                 ' Inverse of the renaming in frmFilter_Load, turning display names back into
                 ' directory names.
-                TmpStr = Replace(TmpStr, "受信箱", "!!!受信箱")
-                TmpStr = Replace(TmpStr, "送信箱", "!!!送信箱")
-                TmpStr = Replace(TmpStr, "ごみ箱", "!!ごみ箱")
+                TmpStr = System.Text.RegularExpressions.Regex.Replace(TmpStr, "^受信箱", "!!!受信箱")
+                TmpStr = System.Text.RegularExpressions.Regex.Replace(TmpStr, "^送信箱", "!!!送信箱")
+                TmpStr = System.Text.RegularExpressions.Regex.Replace(TmpStr, "^ごみ箱", "!!ごみ箱")
 
                 ' Rule texts look like "From: abc" or "From:X abc"; the piece after the first ":"
                 ' starts with "X" only in the second form, which is written with "X" in the fourth

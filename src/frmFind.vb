@@ -534,7 +534,8 @@ Public Class frmFind
                 myFolder = System.IO.Path.GetDirectoryName(CType(targetFiles(i), String))
                 ' The folder column is relative to MailPath. The selection handlers prefix
                 ' "vmgViewer\" to rebuild a tree path from it.
-                myFolder = Replace(myFolder, MailPath & "\", "")
+                myFolder = Replace(myFolder, MailPath & IO.Path.DirectorySeparatorChar, "")
+                myFolder = Replace(myFolder, IO.Path.DirectorySeparatorChar, "\")
                 ' "!!!" must be removed before "!!". The other order turns "!!!x" into "!x".
                 myFolder = Replace(myFolder, "!!!", "")
                 myFolder = Replace(myFolder, "!!", "")

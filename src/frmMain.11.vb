@@ -373,7 +373,8 @@ Partial Public Class frmMain
         End If
 
         ' The original node is removed last. Its FullPath is needed above, and FullPath changes
-        ' once the node is detached.
+        ' once the node is detached. The parent is selected first, so a folder stays selected.
+        TreeView1.SelectedNode = MoveSave.Parent
         MoveSave.Remove()
     End Sub
 

@@ -59,15 +59,11 @@ Partial Public Class frmMain
             outFile.Close()
 
             With TreeView1
-                ' Sorting is turned off while the node is added and its Tag and images are
-                ' set, then turned back on.
-                .Sorted = False
                 newChildNode = .SelectedNode.Nodes.Add(msg)
                 newChildNode.Tag = folder
                 newChildNode.Expand()
                 newChildNode.ImageIndex = 14
                 newChildNode.SelectedImageIndex = 15
-                .Sorted = True
             End With
 
             SortNode(newChildNode.Parent)

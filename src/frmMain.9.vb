@@ -10,6 +10,8 @@ Partial Public Class frmMain
 
 #Region " 「変換」メニューの設定追加部分 "
     Private Sub menuSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuSave.Click
+        'ルートは保存しない（ツリーのメニューと同じ）
+        If TreeView1.SelectedNode.Tag = "root" Then Exit Sub
         '保存ダイアログ保存・上書き確認
         SaveFileDialog1.AddExtension = False
         ' The dialog neither adds an extension nor asks before overwriting. The ".vmg" check below

@@ -207,6 +207,7 @@ See you at noon.
                 Assert.Equal({"会議のお知らせ"}, Column(f, 1))
                 Assert.Single(Directory.GetFiles(Path.Combine(Inbox, "!重複メール"), "*.eml"))
                 Assert.Equal(1, File.ReadAllLines(Path.Combine(Inbox, "!重複メール", "Folder.idx")).Length)
+                Assert.Equal({"受信箱", "送信箱", "ごみ箱"}, f.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
                 f.Close()
             End Sub)
     End Sub
@@ -287,6 +288,7 @@ See you at noon.
     Public Sub SearchFindsBodyWordAndSubjectWord()
         Run(Sub()
                 Dim f = StartWithMails("a.eml", MailA, "b.eml", MailB, "sms.vmg", Sms)
+                f.TreeView1.SelectedNode = f.TreeView1.Nodes(0)
                 f.menuFind.PerformClick()
                 Dim find = Module1.frm2
                 Dim search = Function(word As String, target As RadioButton) As String()
@@ -303,8 +305,12 @@ See you at noon.
                 ' 件名のない SMS
                 Assert.Equal({"(No Subject)"}, search("着き", find.RadioButton3))
                 Assert.Equal({"お昼ごはん"}, search("noon", find.RadioButton3))
+                ' 結果を選ぶと本体がそのフォルダとメールを選ぶ
+                find.ListView1.Items(0).Selected = True
+                Pump()
+                Assert.Equal("vmgViewer\受信箱", f.TreeView1.SelectedNode.FullPath)
+                Assert.Equal({"お昼ごはん"}, f.ListView1.SelectedItems.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(1).Text))
                 ' 見つけた語は表示で強調される（SearchGene が Replace を使う）
-                f.ListView1.Items(2).Selected = True
                 Pump()
                 Assert.Contains(">noon</span>", File.ReadAllText(Path.Combine(ExePath, "html", "html.htm"), Sjis))
                 find.Close()

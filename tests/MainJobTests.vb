@@ -154,6 +154,12 @@ Public Class MainJobTests
                 f.menuSave.PerformClick()
                 Dim saved = {"box_0001.eml", "box_0002.eml"}.Select(Function(n) File.ReadAllText(Path.Combine(d, n), Sjis)).OrderBy(Function(s) s)
                 Assert.Equal({"a@x.example", "b@x.example"}.Select(Function(n) String.Join(vbCrLf, Lines("!!!受信箱", n & ".eml")) & vbCrLf), saved)
+
+                ' The root holds no mail of its own: nothing is saved and the program goes on.
+                f.TreeView1.SelectedNode = f.TreeView1.Nodes(0)
+                FileDialog(Path.Combine(d, "root"), 1)
+                ClickToolbar(f, 2)
+                Assert.False(File.Exists(Path.Combine(d, "root.vmg")))
                 f.Close()
             End Sub)
     End Sub
@@ -310,14 +316,17 @@ Public Class MainJobTests
     Public Sub DeleteFolderToTrashThenForGood()
         Run(Sub()
                 Dim f = StartFresh()
+                Dim other = NewFolder(f, Node(f, "受信箱"), "私用")
                 Dim work = WorkFolder(f)
                 OnMessage(DialogResult.Yes)
                 f.menu4FolderDel.PerformClick()
                 Assert.False(Directory.Exists(Path.Combine(Store, "!!!受信箱", "仕事")))
                 Assert.True(File.Exists(Path.Combine(Store, "!!ごみ箱", "仕事", "a@x.example.eml")))
-                Assert.Empty(Node(f, "受信箱").Nodes)
+                Assert.Equal({other}, Node(f, "受信箱").Nodes.Cast(Of TreeNode)())
                 Assert.Equal(Rule("!!ごみ箱\仕事\", "From", "a@x.example"), FilterDef())
 
+                ' Another folder selected, then the one in ごみ箱 (as its right click selects it).
+                f.TreeView1.SelectedNode = other
                 f.TreeView1.SelectedNode = Node(f, "ごみ箱", "仕事")
                 Assert.Equal({"a@x.example"}, Listed(f))
                 OnMessage(DialogResult.Yes)
@@ -325,6 +334,7 @@ Public Class MainJobTests
                 Assert.False(Directory.Exists(Path.Combine(Store, "!!ごみ箱", "仕事")))
                 Assert.Empty(Node(f, "ごみ箱").Nodes)
                 Assert.Equal("", FilterDef())
+                Assert.NotNull(f.TreeView1.SelectedNode)
                 f.Close()
             End Sub)
     End Sub
@@ -456,7 +466,11 @@ Public Class MainJobTests
                             Rule("!!!受信箱\", "Subject", "Re: 定例") &
                             Rule("!!!受信箱\", "From", "a@x.example", "X")
                 Assert.Equal(after, FilterDef())
-                ' Opened again and left with O.K: the rules keep their order.
+                ' Opened again and left with O.K: the rules keep their order, and only the first part
+                ' of a folder path is a box name.
+                NewFolder(f, Node(f, "受信箱"), "旧受信箱")
+                after &= Rule("!!!受信箱\旧受信箱\", "From", "old@x.example")
+                File.WriteAllText(Path.Combine(Store, "filter.def"), after, Sjis)
                 OnDialog(Sub(d) CType(d, frmFilter).Button2.PerformClick())
                 f.menuFilterSet.PerformClick()
                 Assert.Equal(after, FilterDef())
