@@ -115,10 +115,7 @@ Partial Public Class frmMain
                     Exit Sub
                 End If
 
-                BodyFontName = FontDialog1.Font.Name
-                BodyFontSize = FontDialog1.Font.Size
-                BodyFontStyle = FontDialog1.Font.Style
-                FontDialog1_Apply(sender, e)
+                FontDialog1_Apply(FontDialog1, e)
 
             Case 17 'ｱﾄﾞﾚｽ帳
                 menuAddress_Click(sender, e)
@@ -380,11 +377,11 @@ Partial Public Class frmMain
 
         'コントロールキーが押されているか調べる
         'コントロールキーにはShiftキーも含まれる
-        If (e.KeyState And 8) = 8 And (e.AllowedEffect And DragDropEffects.Copy) = DragDropEffects.Copy Then
+        If (Control.ModifierKeys And Keys.Control) = Keys.Control And (e.AllowedEffect And DragDropEffects.Copy) = DragDropEffects.Copy Then
             'コントロールキーが押されていればCopy
             'ShiftとCtrlが同時に押されていればＣopy
             e.Effect = DragDropEffects.Copy
-        ElseIf (e.KeyState And 32) = 32 And (e.AllowedEffect And DragDropEffects.Link) = DragDropEffects.Link Then
+        ElseIf (Control.ModifierKeys And Keys.Alt) = Keys.Alt And (e.AllowedEffect And DragDropEffects.Link) = DragDropEffects.Link Then
             'ALTキーが押されていればLink
             e.Effect = DragDropEffects.Link
         ElseIf (e.AllowedEffect And DragDropEffects.Move) = DragDropEffects.Move Then
@@ -406,10 +403,9 @@ Partial Public Class frmMain
 
                 '移動不可ノードは移動不能にする
                 If dropTarget IsNot Nothing AndAlso dropTarget IsNot desktopLV AndAlso dropTarget.FullPath <> "vmgViewer" Then
-                    ' KeyState 1 is the left button and 32 is Alt. With both held, the pointer
-                    ' folder is always selected, because an Alt drop opens that folder's filter
-                    ' dialog.
-                    If (e.KeyState And (1 + 32)) <> (1 + 32) Then
+                    ' With Alt held, the pointer folder is always selected, because an Alt drop
+                    ' opens that folder's filter dialog.
+                    If (Control.ModifierKeys And Keys.Alt) <> Keys.Alt Then
                         '移動ノードが同じでない時はノード移動、同じ場合はリスト選択とし無効化
                         If dropTarget Is Savetarget = False Then
                             '選択場所が変わった時は「選択」
@@ -506,7 +502,7 @@ Partial Public Class frmMain
         desktopLV = CType(e.Data.GetData(GetType(System.Windows.Forms.ListView)), ListView)
 
         ' Alt held: no move. The filter dialog opens for the folder under the pointer.
-        If (e.KeyState And 32) = 32 Then
+        If (Control.ModifierKeys And Keys.Alt) = Keys.Alt Then
             'マウスポインタのあるフォルダを取得する
             FilterNode = dropTarget.FullPath
             frm1 = Me

@@ -619,6 +619,13 @@ L0:
     Private Sub FontDialog1_Apply(ByVal sender As Object, ByVal e As System.EventArgs) Handles FontDialog1.Apply
         Dim filename As String
 
+        'フォントダイアログ（適用・OK）からはダイアログのフォントを使う
+        If sender Is FontDialog1 Then
+            BodyFontName = FontDialog1.Font.Name
+            BodyFontSize = FontDialog1.Font.Size
+            BodyFontStyle = FontDialog1.Font.Style
+        End If
+
         filename = System.IO.Path.Combine(HtmlPath, "html.css")
 
         Dim body As String

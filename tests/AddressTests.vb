@@ -27,9 +27,7 @@ Public Class AddressTests
 
     ' Ctrl を押しながらメールを選ぶ (本文は開かない)
     Private Sub CtrlSelect(ByVal f As frmMain)
-        CallPrivate(f, "ListView1_KeyDown", f.ListView1, New KeyEventArgs(Keys.ControlKey))
-        f.ListView1.Items(0).Selected = True
-        CallPrivate(f, "ListView1_KeyUp", f.ListView1, New KeyEventArgs(Keys.ControlKey))
+        Holding(f, "ctrl", Sub() f.ListView1.Items(0).Selected = True)
     End Sub
 
     ' 次に開く入力画面の TextBox に入れて O.K (address が Nothing なら TextBox2 はそのまま)

@@ -131,6 +131,35 @@ Public Module AppHost
         Return CStr(field.GetValue(f))
     End Function
 
+    Public Function Xdo(ByVal args As String) As String
+        Dim p = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim out = p.StandardOutput.ReadToEnd().Trim()
+        p.WaitForExit()
+        Return out
+    End Function
+
+    ''' <summary>Runs act while a modifier key (xdotool's name: ctrl, alt) is held down on the
+    ''' keyboard, so that Control.ModifierKeys reads it as the program does.</summary>
+    Public Sub Holding(ByVal f As Form, ByVal key As String, ByVal act As Action)
+        Xdo("windowfocus --sync " & f.Handle.ToString())
+        Xdo("keydown " & key)
+        Try
+            For i = 1 To 50
+                Pump()
+                If Control.ModifierKeys <> Keys.None Then Exit For
+                Thread.Sleep(20)
+            Next
+            act()
+        Finally
+            Xdo("keyup " & key)
+            For i = 1 To 50
+                Pump()
+                If Control.ModifierKeys = Keys.None Then Exit For
+                Thread.Sleep(20)
+            Next
+        End Try
+    End Sub
+
     ''' <summary>Clicks toolbar button i of the main window.</summary>
     Public Sub ClickToolbar(ByVal f As frmMain, ByVal i As Integer)
         CallPrivate(f, "ToolBar1_ButtonClick", f.ToolBar1, New ToolBarButtonClickEventArgs(f.ToolBar1.Buttons(i)))

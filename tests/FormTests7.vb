@@ -9,13 +9,6 @@ Public Class FormTests7
         SaveSetting("vmgViewer", "Option", "SecPass", EncryptString(pw, "vmgViewer"))
     End Sub
 
-    Private Shared Function Xdo(ByVal args As String) As String
-        Dim p = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim out = p.StandardOutput.ReadToEnd().Trim()
-        p.WaitForExit()
-        Return out
-    End Function
-
     ' Acts on the next modal window from its own message loop: Mono fires no timer tick while a
     ' tick is running, so a window that opens another modal one must not be answered in the tick.
     Private Shared Sub Later(ByVal act As Action(Of Form))

@@ -46,11 +46,11 @@ Public Class MainJobTests
 
     ' Ctrl+click on the rows, as a user picks mails without opening them.
     Private Shared Sub Pick(ByVal f As frmMain, ParamArray ids() As String)
-        CallPrivate(f, "ListView1_KeyDown", f.ListView1, New KeyEventArgs(Keys.ControlKey))
-        For Each i As ListViewItem In f.ListView1.Items
-            i.Selected = ids.Contains(i.SubItems(6).Text)
-        Next
-        CallPrivate(f, "ListView1_KeyUp", f.ListView1, New KeyEventArgs(Keys.ControlKey))
+        Holding(f, "ctrl", Sub()
+                               For Each i As ListViewItem In f.ListView1.Items
+                                   i.Selected = ids.Contains(i.SubItems(6).Text)
+                               Next
+                           End Sub)
     End Sub
 
     ' Mono's file dialog: the name typed in, the type picked, then Save (or Open) pressed.
@@ -94,13 +94,17 @@ Public Class MainJobTests
 
     ' A drag as the program joins it: ItemDrag raises DragFlg before DoDragDrop (which needs a
     ' real pointer, so the test takes its place), then DragOver at the folder, then DragDrop.
-    Private Shared Sub Drag(ByVal f As frmMain, ByVal item As Object, ByVal target As TreeNode, ByVal keys As Integer)
+    ' The modifier (xdotool's name, or "") is held on the keyboard: Mono's drag reports KeyState 0.
+    Private Shared Sub Drag(ByVal f As frmMain, ByVal item As Object, ByVal target As TreeNode, Optional ByVal key As String = "")
         f.GetType().GetField("DragFlg", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, 1)
         target.EnsureVisible()
         Dim p = f.TreeView1.PointToScreen(New Point(target.Bounds.X + 2, target.Bounds.Y + 2))
-        Dim e As New DragEventArgs(New DataObject(item), keys, p.X, p.Y, DragDropEffects.All Or DragDropEffects.Link, DragDropEffects.None)
-        CallPrivate(f, "TreeView1_DragOver", f.TreeView1, e)
-        CallPrivate(f, "TreeView1_DragDrop", f.TreeView1, e)
+        Dim e As New DragEventArgs(New DataObject(item), 0, p.X, p.Y, DragDropEffects.All Or DragDropEffects.Link, DragDropEffects.None)
+        Dim drop = Sub()
+                       CallPrivate(f, "TreeView1_DragOver", f.TreeView1, e)
+                       CallPrivate(f, "TreeView1_DragDrop", f.TreeView1, e)
+                   End Sub
+        If key = "" Then drop() Else Holding(f, key, drop)
         Pump()
     End Sub
 
@@ -262,10 +266,10 @@ Public Class MainJobTests
                 Dim work = NewFolder(f, Node(f, "受信箱"), "仕事")
                 f.TreeView1.SelectedNode = Node(f, "受信箱")
                 Pick(f, "a@x.example")
-                Drag(f, f.ListView1.SelectedItems(0), work, 1)
+                Drag(f, f.ListView1.SelectedItems(0), work)
                 Assert.Equal({"b@x.example"}, Listed(f))
                 Pick(f, "b@x.example")
-                Drag(f, f.ListView1.SelectedItems(0), work, 1 + 8)
+                Drag(f, f.ListView1.SelectedItems(0), work, "ctrl")
                 Assert.Equal({"b@x.example"}, Listed(f))
                 f.TreeView1.SelectedNode = work
                 Assert.Equal({"a@x.example", "b@x.example"}, Listed(f))
@@ -344,14 +348,14 @@ Public Class MainJobTests
         Run(Sub()
                 Dim f = StartFresh()
                 Dim work = WorkFolder(f)
-                Drag(f, work, Node(f, "送信箱"), 1)
+                Drag(f, work, Node(f, "送信箱"))
                 Assert.False(Directory.Exists(Path.Combine(Store, "!!!受信箱", "仕事")))
                 Assert.True(File.Exists(Path.Combine(Store, "!!!送信箱", "仕事", "a@x.example.eml")))
                 Assert.Equal(Rule("!!!送信箱\仕事\", "From", "a@x.example"), FilterDef())
                 Assert.Equal("vmgViewer\送信箱\仕事", f.TreeView1.SelectedNode.FullPath)
 
                 Dim moved = Node(f, "送信箱", "仕事")
-                Drag(f, moved, Node(f, "受信箱"), 1 + 8)
+                Drag(f, moved, Node(f, "受信箱"), "ctrl")
                 Assert.True(File.Exists(Path.Combine(Store, "!!!受信箱", "仕事", "a@x.example.eml")))
                 Assert.True(File.Exists(Path.Combine(Store, "!!!送信箱", "仕事", "a@x.example.eml")))
                 f.Close()
@@ -493,7 +497,7 @@ Public Class MainJobTests
                              g.Button4.PerformClick()
                              g.Button2.PerformClick()
                          End Sub)
-                Drag(f, f.ListView1.SelectedItems(0), friends, 1 + 32)
+                Drag(f, f.ListView1.SelectedItems(0), friends, "alt")
                 Assert.Equal("0 a@x.example vmgViewer\受信箱\友達", seen)
                 Assert.Equal(Rule("!!!受信箱\友達\", "From", "a@x.example"), FilterDef())
                 Assert.Equal({"a@x.example"}, Listed(f))

@@ -83,6 +83,8 @@ memo
                 Assert.Contains("今日は晴れ<img src='" & Path.Combine(ExePath, "html") & "\images\f89f.gif'> a&lt;b &amp; c", html)
                 Assert.Contains("<a href='http://example.com/' target='_blank'>http://example.com/</a>", html)
                 Assert.Contains("今日は晴れ a<b & c", ViewText(f))
+                ' Ctrl pressed in the list and released in a dialog (Ctrl+O): the next mail still shows.
+                CallPrivate(f, "ListView1_KeyDown", f.ListView1, New KeyEventArgs(Keys.ControlKey))
                 ShowMail(f, 1)
                 Assert.Equal({"photo.jpg", "memo.txt"}, f.ListView2.Items.Cast(Of ListViewItem).Select(Function(it) it.Text).ToArray())
                 Assert.Contains("<p>写真です</p><img src=""" & Path.Combine(ExePath, "mail", "attach", "temp", "photo.jpg") & """>", HtmlFile())
@@ -103,7 +105,15 @@ memo
                 ClickToolbar(f, 8)
                 Assert.Equal(0, f.ListView1.SelectedIndices(0))
                 Assert.Contains("line 80", ViewText(f))
-                Dim space = Sub() CallPrivate(f, "frmMain_KeyPress", f, New KeyPressEventArgs(" "c))
+                ' Space in the list as the run loop hands it on: the list's key handling first, then
+                ' the form's key preview.
+                f.ListView1.Focus()
+                Dim space = Sub()
+                                Dim m = Message.Create(f.ListView1.Handle, &H100, New IntPtr(Keys.Space), IntPtr.Zero)
+                                If f.ListView1.PreProcessControlMessage(m) <> PreProcessControlState.MessageProcessed Then
+                                    CallPrivate(f, "frmMain_KeyPress", f, New KeyPressEventArgs(" "c))
+                                End If
+                            End Sub
                 space()
                 Assert.Equal(0, f.ListView1.SelectedIndices(0))
                 Assert.True(CType(f.AxWebBrowser1.Document, mshtml.DispHTMLDocument).body.scrollTop > 0)
@@ -126,12 +136,24 @@ memo
                 OnDialog(Sub(dlg)
                              f.FontDialog1.Font = New Font(FontFamily.GenericSerif, 14, FontStyle.Bold)
                              dlg.DialogResult = DialogResult.OK
+                             ' Mono shows the same dialog window again on the next ShowDialog.
+                             dlg.Tag = Nothing
                          End Sub)
                 ClickToolbar(f, 16)
                 Dim css = File.ReadAllText(Path.Combine(ExePath, "html", "html.css"), Sjis)
                 Assert.Contains("font-size: 14pt;" & vbCrLf & "font-family: '" & FontFamily.GenericSerif.Name & "';" & vbCrLf & "font-weight: bold;", css)
                 Assert.NotSame(before, f.AxWebBrowser1.Document)
                 Assert.Contains("今日は晴れ", ViewText(f))
+
+                ' Another size picked in the dialog and Apply pressed, then キャンセル: the css has it.
+                OnDialog(Sub(dlg)
+                             Dim sizes = dlg.Controls.OfType(Of ListBox)().First(Function(l) l.Text = "14")
+                             sizes.SelectedItem = "20"
+                             dlg.Controls.OfType(Of Button)().First(Function(b) b.Text = "Apply").PerformClick()
+                             dlg.DialogResult = DialogResult.Cancel
+                         End Sub)
+                ClickToolbar(f, 16)
+                Assert.Contains("font-size: 20pt;", File.ReadAllText(Path.Combine(ExePath, "html", "html.css"), Sjis))
                 f.Close()
             End Sub)
     End Sub
