@@ -110,6 +110,8 @@ Public Class frmFind
 
         strSearch.Clear()
 
+        'Monoはフォームの拡大縮小の後にボタンを動かすため、配置をやり直す
+        frmFind_SizeChanged(sender, e)
     End Sub
 
     Private Sub frmFind_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
@@ -160,17 +162,16 @@ Public Class frmFind
     End Sub
 
     Private Sub frmFind_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
-        'リサイズ用
-        Me.Button1.Location = New Point(Me.Width - 96, 8)
-        Me.Button3.Location = New Point(Me.Width - 96, 32)
-        Me.Button4.Location = New Point(Me.Width - 96, 56)
-        Me.Button2.Location = New Point(Me.Width - 96, 96)
+        'リサイズ用（ボタンと一覧は自分の大きさから置く。Monoでは既定のフォントに合わせて拡大される）
+        Me.Button1.Location = New Point(Me.ClientSize.Width - Me.Button1.Width - 8, 8)
+        Me.Button3.Location = New Point(Me.ClientSize.Width - Me.Button3.Width - 8, 32)
+        Me.Button4.Location = New Point(Me.ClientSize.Width - Me.Button4.Width - 8, 56)
+        Me.Button2.Location = New Point(Me.ClientSize.Width - Me.Button2.Width - 8, 96)
         Me.Label4.Location = New Point(Me.Button1.Location.X - 56, 144)
         Me.Label3.Location = New Point(Me.Label4.Location.X + 48, 144)
         Me.ComboBox2.Width = Me.Button1.Location.X - Me.ComboBox2.Location.X - 56
         Me.ListView1.Width = Me.Width - 24
-        ' At the minimum height 250 the list is 56 px tall.
-        Me.ListView1.Height = Me.Height - 194
+        Me.ListView1.Height = Me.ClientSize.Height - Me.ListView1.Top - 6
         Me.CheckBox4.Location = New Point(Me.ComboBox2.Location.X + Me.ComboBox2.Width + 6, 11)
     End Sub
 

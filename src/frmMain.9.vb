@@ -693,8 +693,9 @@ Partial Public Class frmMain
     Private Sub menuHelp2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuHelp2.Click
         Dim filPath As String
         filPath = System.IO.Path.Combine(execPath, "vmgViewer.chm")
-        ' The help file opens through its shell file association from the program folder.
-        System.Diagnostics.Process.Start(filPath)
+        ' The help file opens through its shell file association from the program folder (the
+        ' shell's open, as the attachment list's fallback uses; Mono's Process.Start opens no file).
+        ShellExecute(Me.Handle, "open", filPath, Nothing, execPath, 1)
 
     End Sub
 

@@ -60,7 +60,7 @@ Partial Class frmRun
         'frmRun
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 12)
-        Me.ClientSize = New System.Drawing.Size(264, 92)
+        Me.ClientSize = New System.Drawing.Size(264, 112)
         Me.ControlBox = False
         Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.Label2)

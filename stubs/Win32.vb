@@ -47,8 +47,9 @@ Module Win32
     End Function
 
     ''' <summary>
-    ''' Hands the request on to the desktop's opener (xdg-open). The Windows open-with dialog
-    ''' (RUNDLL32 Shell32.dll,OpenAs_RunDLL file) opens the file it names. Success is above 32.
+    ''' Hands the request on to the desktop's opener (xdg-open): an open request opens lpFile, and
+    ''' the Windows open-with dialog (RUNDLL32 Shell32.dll,OpenAs_RunDLL file) opens the file it
+    ''' names. Success is above 32.
     ''' </summary>
     Public Function ShellExecute(ByVal hWnd As IntPtr, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Long) As Long
         Const OpenAs As String = "OpenAs_RunDLL "

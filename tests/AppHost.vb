@@ -160,6 +160,29 @@ Public Module AppHost
         End Try
     End Sub
 
+    ''' <summary>Runs act with a desktop opener (xdg-open) on PATH that only records what it is
+    ''' handed, and returns that.</summary>
+    Public Function OpenedBy(ByVal act As Action) As String
+        Dim dir = Path.Combine(Path.GetTempPath(), "vmgViewer.Tests.opener")
+        If Directory.Exists(dir) Then Directory.Delete(dir, True)
+        Directory.CreateDirectory(dir)
+        Dim opened = Path.Combine(dir, "opened")
+        File.WriteAllText(Path.Combine(dir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > """ & opened & """" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(dir, "xdg-open") & """").WaitForExit()
+        Dim oldPath = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", dir & ":" & oldPath)
+        Try
+            act()
+            For i = 1 To 50
+                If File.Exists(opened) AndAlso File.ReadAllText(opened) <> "" Then Exit For
+                Thread.Sleep(100)
+            Next
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+        End Try
+        Return If(File.Exists(opened), File.ReadAllText(opened).Trim(), "")
+    End Function
+
     ''' <summary>Clicks toolbar button i of the main window.</summary>
     Public Sub ClickToolbar(ByVal f As frmMain, ByVal i As Integer)
         CallPrivate(f, "ToolBar1_ButtonClick", f.ToolBar1, New ToolBarButtonClickEventArgs(f.ToolBar1.Buttons(i)))

@@ -507,6 +507,30 @@ Public Class MainJobTests
 
     '----- 5. layout -----
 
+    ' Mono scales the forms to this machine's default font: the search window's buttons and list
+    ' and the progress window's bar stay inside their windows.
+    <Fact>
+    Public Sub SearchAndProgressWindowsHoldTheirControls()
+        Run(Sub()
+                Dim f = StartFresh()
+                f.menuFind.PerformClick()
+                Pump()
+                Dim find = Module1.frm2
+                For Each c As Control In {find.Button1, find.Button2, find.Button3, find.Button4, find.ListView1}
+                    Assert.True(find.ClientRectangle.Contains(c.Bounds), c.Name & " " & c.Bounds.ToString() & " in " & find.ClientSize.ToString())
+                Next
+                find.Close()
+                Dim progress As New frmRun
+                progress.Show()
+                Pump()
+                For Each c As Control In {progress.ProgressBar1, progress.Label2, progress.Label3}
+                    Assert.True(progress.ClientRectangle.Contains(c.Bounds), c.Name & " " & c.Bounds.ToString() & " in " & progress.ClientSize.ToString())
+                Next
+                progress.Close()
+                f.Close()
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub LayoutCaptionsAndMaximiseKeptToNextStart()
         Run(Sub()

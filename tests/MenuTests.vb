@@ -23,6 +23,10 @@ Public Class MenuTests
                     item.PerformClick()
                 Next
                 Assert.Equal({"frmAbout", "frmFilter"}, opened)
+
+                ' 目次: the help file that the build puts beside the exe, handed to the desktop opener.
+                Assert.True(File.Exists(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "vmgViewer.chm")))
+                Assert.Equal(Path.Combine(ExePath, "vmgViewer.chm"), OpenedBy(AddressOf f.menuHelp2.PerformClick))
                 f.Close()
             End Sub)
     End Sub

@@ -179,24 +179,13 @@ memo
                 Assert.Equal({0, 1}, f.ListView2.Items.Cast(Of ListViewItem).Select(Function(it) it.ImageIndex).ToArray())
                 Assert.Equal(2, f.ImageList2.Images.Count)
                 Dim temp = Path.Combine(ExePath, "mail", "attach", "temp")
-                ' 開く: デスクトップの開くコマンド（xdg-open）に渡る。ここでは記録するだけのもの
+                ' 開く: デスクトップの開くコマンド（xdg-open）に渡る
+                f.ListView2.Items(1).Selected = True
+                Assert.Equal(Path.Combine(temp, "memo.txt"), OpenedBy(AddressOf f.MenuItem10.PerformClick))
+                ' 名前を付けて保存
                 Dim dir = Path.Combine(Path.GetTempPath(), "vmgViewer.Tests.attach")
                 If Directory.Exists(dir) Then Directory.Delete(dir, True)
                 Directory.CreateDirectory(dir)
-                Dim opened = Path.Combine(dir, "opened")
-                File.WriteAllText(Path.Combine(dir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > """ & opened & """" & vbLf)
-                Process.Start("chmod", "+x """ & Path.Combine(dir, "xdg-open") & """").WaitForExit()
-                Dim oldPath = Environment.GetEnvironmentVariable("PATH")
-                Environment.SetEnvironmentVariable("PATH", dir & ":" & oldPath)
-                f.ListView2.Items(1).Selected = True
-                f.MenuItem10.PerformClick()
-                For i = 1 To 50
-                    If File.Exists(opened) AndAlso File.ReadAllText(opened) <> "" Then Exit For
-                    Threading.Thread.Sleep(100)
-                Next
-                Environment.SetEnvironmentVariable("PATH", oldPath)
-                Assert.Equal(Path.Combine(temp, "memo.txt"), File.ReadAllText(opened).Trim())
-                ' 名前を付けて保存
                 f.ListView2.Items(1).Selected = False
                 f.ListView2.Items(0).Selected = True
                 f.SaveFileDialog1.InitialDirectory = dir
