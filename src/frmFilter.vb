@@ -371,9 +371,9 @@ Public Class frmFilter
             Exit Sub
         End If
         ' Deleting a group's last rule removes the group too, so no empty group remains; a group
-        ' that is the only child of the top node is removed alone.
+        ' that is the only child of the root is removed alone.
         If ChgNode.Parent.GetNodeCount(False) = 1 Then
-            If ChgNode.Parent.FullPath = TreeView1.TopNode.FullPath Then
+            If ChgNode.Parent.FullPath = TreeView1.Nodes(0).FullPath Then
                 ChgNode.Remove()
             Else
                 ChgNode.Parent.Remove()

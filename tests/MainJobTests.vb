@@ -478,6 +478,25 @@ Public Class MainJobTests
                 OnDialog(Sub(d) CType(d, frmFilter).Button2.PerformClick())
                 f.menuFilterSet.PerformClick()
                 Assert.Equal(after, FilterDef())
+                ' The only group, its rules scrolled up past the top of the tree, deleted: the
+                ' root stays, and O.K writes no rule.
+                WriteFilterDef(Enumerable.Range(1, 30).Select(Function(n) "!!!受信箱\|From|r" & n & "@x.example|").ToArray())
+                Dim left = ""
+                OnDialog(Sub(d)
+                             Dim g = CType(d, frmFilter)
+                             g.TreeView1.ExpandAll()
+                             g.TreeView1.SelectedNode = g.TreeView1.Nodes(0).Nodes(0)
+                             g.TreeView1.TopNode = g.TreeView1.Nodes(0).Nodes(0).Nodes(2)
+                             g.BeginInvoke(New MethodInvoker(Sub()
+                                                                 g.Button1.PerformClick()
+                                                                 left = String.Join(",", g.TreeView1.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text & n.Nodes.Count))
+                                                                 If g.TreeView1.Nodes.Count = 1 Then g.Button2.PerformClick() Else g.Close()
+                                                             End Sub))
+                         End Sub)
+                OnMessage(DialogResult.Yes)
+                f.menuFilterSet.PerformClick()
+                Assert.Equal("振り分け設定0", left)
+                Assert.Equal("", FilterDef())
                 f.Close()
             End Sub)
     End Sub
