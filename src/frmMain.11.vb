@@ -272,8 +272,10 @@ Partial Public Class frmMain
         Dim clsNode As TreeNode
 
         ' The clone is taken after FolderMove, so it carries any number suffix added on a name
-        ' clash. Its Tag is then rebuilt from its new place under the trash.
+        ' clash. Its Tag is then rebuilt from its new place under the trash. The original node
+        ' takes its old name back, so the keys for the old location below are its real paths.
         clsNode = DelNode.Clone
+        DelNode.Text = Mid(Target, InStrRev(Target, "\") + 1)
         If Strings.Left(DelNode.FullPath, 13) <> "vmgViewer\ごみ箱" Then
             WorkNode.Nodes.Add(clsNode)
             WorkNode.Expand()

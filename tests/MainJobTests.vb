@@ -339,6 +339,16 @@ Public Class MainJobTests
                 Assert.Empty(Node(f, "ごみ箱").Nodes)
                 Assert.Equal("", FilterDef())
                 Assert.NotNull(f.TreeView1.SelectedNode)
+
+                ' A name ごみ箱 already holds: the folder goes there numbered, and its rules follow it.
+                WorkFolder(f)
+                OnMessage(DialogResult.Yes)
+                f.menu4FolderDel.PerformClick()
+                WorkFolder(f)
+                OnMessage(DialogResult.Yes)
+                f.menu4FolderDel.PerformClick()
+                Assert.Equal({"仕事", "仕事1"}, Node(f, "ごみ箱").Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+                Assert.Equal(Rule("!!ごみ箱\仕事1\", "From", "a@x.example"), FilterDef())
                 f.Close()
             End Sub)
     End Sub
