@@ -629,9 +629,10 @@ Public Class frmFind
                 If found Then
                     ' And binds tighter than Or, so the test reads as "no filter, or exact colour,
                     ' or (all colours and any non-zero status)". Status values 1 to 6 line up with
-                    ' the ComboBox1 indexes.
-                    If frm2.ComboBox1.SelectedIndex = 0 Or CDbl(xvmgviewerstatus) = frm2.ComboBox1.SelectedIndex _
-                        Or frm2.ComboBox1.SelectedIndex = 7 And CDbl(xvmgviewerstatus) <> 0 Then
+                    ' the ComboBox1 indexes. A missing header reads as 0, as IndexRebuild lists it,
+                    ' and so does a value with no number.
+                    If frm2.ComboBox1.SelectedIndex = 0 Or Val(xvmgviewerstatus) = frm2.ComboBox1.SelectedIndex _
+                        Or frm2.ComboBox1.SelectedIndex = 7 And Val(xvmgviewerstatus) <> 0 Then
                         frm2.ListView1.Items.Add(New System.Windows.Forms.ListViewItem(New String() {subject, fromSw, dateStr, myFolder, messageId}))
                         frm2.Label4.Text = CStr(frm2.ListView1.Items.Count)
                         frm2.Label4.Refresh()

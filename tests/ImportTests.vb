@@ -313,6 +313,9 @@ See you at noon.
                 ' 見つけた語は表示で強調される（SearchGene が Replace を使う）
                 Pump()
                 Assert.Contains(">noon</span>", File.ReadAllText(Path.Combine(ExePath, "html", "html.htm"), Sjis))
+                ' 手で置いたメール（X-vmgViewer-Status が無い）も見つかる
+                File.WriteAllText(Path.Combine(Inbox, "copied.eml"), "From: jiro@example.jp" & vbCrLf & "Subject: memo" & vbCrLf & vbCrLf & "copied by hand" & vbCrLf, Sjis)
+                Assert.Equal({"memo"}, search("memo", find.RadioButton2))
                 find.Close()
                 f.Close()
             End Sub)
