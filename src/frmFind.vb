@@ -401,6 +401,8 @@ Public Class frmFind
     ''' <summary>
     ''' Runs on the worker thread started by Button1_Click. Being Shared, it reaches this dialog
     ''' only through frm2 and the main window through frm1, so frm2 must already be this instance.
+    ''' The statements that change the dialog, or read the main window's tree, run on the
+    ''' dialog's thread through frm2.Invoke.
     ''' </summary>
     Public Shared Sub SearchMain()
         Dim i As Integer
@@ -424,8 +426,10 @@ Public Class frmFind
         Dim targetFiles As New ArrayList
 
         Cursor.Current = Cursors.WaitCursor
-        frm2.ListView1.Items.Clear()
-        searchStr = frm1.TreeView1.SelectedNode.Tag
+        frm2.Invoke(New MethodInvoker(Sub()
+            frm2.ListView1.Items.Clear()
+            searchStr = frm1.TreeView1.SelectedNode.Tag
+        End Sub))
         ' The root node's Tag is "root" rather than a path, so it maps to MailPath.
         If CStr(searchStr) = "root" Then
             searchStr = MailPath
@@ -448,9 +452,11 @@ Public Class frmFind
             End If
 
             '検索文字列を解析
-            frm2.ComboBox2.Text = Replace(frm2.ComboBox2.Text, "　", " ")
-            frm2.ComboBox2.Text = Trim(frm2.ComboBox2.Text)
-            strArray = Split(frm2.ComboBox2.Text, " ")
+            frm2.Invoke(New MethodInvoker(Sub()
+                frm2.ComboBox2.Text = Replace(frm2.ComboBox2.Text, "　", " ")
+                frm2.ComboBox2.Text = Trim(frm2.ComboBox2.Text)
+                strArray = Split(frm2.ComboBox2.Text, " ")
+            End Sub))
             strSearch.Clear()
             For i = 0 To UBound(strArray)
                 If strArray(i) <> "" Then
@@ -541,7 +547,7 @@ Public Class frmFind
                 myFolder = Replace(myFolder, "!!!", "")
                 myFolder = Replace(myFolder, "!!", "")
 
-                frm2.Text = "検索中．．．(ESCキーで中断) " & myFolder
+                frm2.Invoke(New MethodInvoker(Sub() frm2.Text = "検索中．．．(ESCキーで中断) " & myFolder))
 
                 ' An empty query matches every mail; the colour filter below still applies.
                 If frm2.ComboBox2.Text = "" Then
@@ -633,9 +639,11 @@ Public Class frmFind
                     ' and so does a value with no number.
                     If frm2.ComboBox1.SelectedIndex = 0 Or Val(xvmgviewerstatus) = frm2.ComboBox1.SelectedIndex _
                         Or frm2.ComboBox1.SelectedIndex = 7 And Val(xvmgviewerstatus) <> 0 Then
-                        frm2.ListView1.Items.Add(New System.Windows.Forms.ListViewItem(New String() {subject, fromSw, dateStr, myFolder, messageId}))
-                        frm2.Label4.Text = CStr(frm2.ListView1.Items.Count)
-                        frm2.Label4.Refresh()
+                        frm2.Invoke(New MethodInvoker(Sub()
+                            frm2.ListView1.Items.Add(New System.Windows.Forms.ListViewItem(New String() {subject, fromSw, dateStr, myFolder, messageId}))
+                            frm2.Label4.Text = CStr(frm2.ListView1.Items.Count)
+                            frm2.Label4.Refresh()
+                        End Sub))
                     End If
                 End If
                 ' Yields the rest of the time slice after each file.
@@ -649,25 +657,27 @@ Public Class frmFind
         End If
 
         '完了
-        frm2.Label4.Text = CStr(frm2.ListView1.Items.Count)
-        frm2.Label4.Refresh()
-        myFolder = frm1.TreeView1.SelectedNode.FullPath
-        myFolder = Strings.Right(myFolder, Len(myFolder) - InStr(myFolder, "\"))
-        frm2.Text = "検索 [" & myFolder & "]"
-        frm2.Refresh()
-        frm2.ComboBox2.Enabled = True
-        frm2.GroupBox1.Enabled = True
-        frm2.CheckBox1.Enabled = True
-        frm2.CheckBox2.Enabled = True
-        frm2.CheckBox3.Enabled = True
-        frm2.Button1.Enabled = True
-        frm2.Button2.Enabled = True
-        frm2.Button3.Enabled = False
-        frm2.Button4.Enabled = True
-        frm2.ComboBox1.Enabled = True
-        If frm2.ListView1.Items.Count = 0 Then
-            frm2.ComboBox2.Focus()
-        End If
+        frm2.Invoke(New MethodInvoker(Sub()
+            frm2.Label4.Text = CStr(frm2.ListView1.Items.Count)
+            frm2.Label4.Refresh()
+            myFolder = frm1.TreeView1.SelectedNode.FullPath
+            myFolder = Strings.Right(myFolder, Len(myFolder) - InStr(myFolder, "\"))
+            frm2.Text = "検索 [" & myFolder & "]"
+            frm2.Refresh()
+            frm2.ComboBox2.Enabled = True
+            frm2.GroupBox1.Enabled = True
+            frm2.CheckBox1.Enabled = True
+            frm2.CheckBox2.Enabled = True
+            frm2.CheckBox3.Enabled = True
+            frm2.Button1.Enabled = True
+            frm2.Button2.Enabled = True
+            frm2.Button3.Enabled = False
+            frm2.Button4.Enabled = True
+            frm2.ComboBox1.Enabled = True
+            If frm2.ListView1.Items.Count = 0 Then
+                frm2.ComboBox2.Focus()
+            End If
+        End Sub))
     End Sub
 
     Private Sub ComboBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboBox2.KeyPress

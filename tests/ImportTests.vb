@@ -291,6 +291,10 @@ See you at noon.
                 f.TreeView1.SelectedNode = f.TreeView1.Nodes(0)
                 f.menuFind.PerformClick()
                 Dim find = Module1.frm2
+                ' 検索のスレッドは画面に触れず、件数は画面のスレッドで書かれる
+                Dim ui = Threading.Thread.CurrentThread
+                Dim offThread = 0
+                AddHandler find.Label4.TextChanged, Sub() If Threading.Thread.CurrentThread IsNot ui Then offThread += 1
                 Dim search = Function(word As String, target As RadioButton) As String()
                                  find.ComboBox2.Text = word
                                  target.Checked = True
@@ -316,6 +320,7 @@ See you at noon.
                 ' 手で置いたメール（X-vmgViewer-Status が無い）も見つかる
                 File.WriteAllText(Path.Combine(Inbox, "copied.eml"), "From: jiro@example.jp" & vbCrLf & "Subject: memo" & vbCrLf & vbCrLf & "copied by hand" & vbCrLf, Sjis)
                 Assert.Equal({"memo"}, search("memo", find.RadioButton2))
+                Assert.Equal(0, offThread)
                 find.Close()
                 f.Close()
             End Sub)
