@@ -46,6 +46,9 @@ Partial Public Class frmMain
                     tempword = Replace(tempword, "^", "\^")
                     tempword = Replace(tempword, "+", "\+")
                     tempword = Replace(tempword, "|", "\|")
+                    tempword = Replace(tempword, "$", "\$")
+                    tempword = Replace(tempword, "{", "\{")
+                    tempword = Replace(tempword, "}", "\}")
                     ' With CheckBox2 unchecked, the word is also tried in full-width, narrow, and
                     ' full-width upper and lower forms, so either width matches. With CheckBox1
                     ' unchecked, the case variants and the 'i' flag are added.
