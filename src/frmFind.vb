@@ -372,6 +372,7 @@ Public Class frmFind
 
         ' The last result was removed, so there is nothing left to select.
         If idx < 0 Then
+            frm2.Label4.Text = CStr(frm2.ListView1.Items.Count)
             Exit Sub
         End If
 
