@@ -555,65 +555,69 @@ Partial Public Class frmMain
 
         'フィルタルール読込
         Dim objStreamReader As New System.IO.StreamReader(filterFile, System.Text.Encoding.GetEncoding(932))
-        While (objStreamReader.Peek() > -1)
-            rule = Split(objStreamReader.ReadLine(), Chr(9))
+        ' Finally closes the rule file also when a rule or a move throws.
+        Try
+            While (objStreamReader.Peek() > -1)
+                rule = Split(objStreamReader.ReadLine(), Chr(9))
 
-            '検索キーで整列
-            Dim command As String
-            ' Field 0 is the target folder under MailPath, and fields 1 and 2 form the
-            ' "key:=value" search. For example, "Work<TAB>from<TAB>abc" runs from:=abc and moves
-            ' matches to MailPath\Work.
-            command = rule(1) & ":=" & rule(2)
-            Dim result As Object
-            result = bobj.SortMail(dropmailpath, _
-                    "date:", 0, command)
+                '検索キーで整列
+                Dim command As String
+                ' Field 0 is the target folder under MailPath, and fields 1 and 2 form the
+                ' "key:=value" search. For example, "Work<TAB>from<TAB>abc" runs from:=abc and moves
+                ' matches to MailPath\Work.
+                command = rule(1) & ":=" & rule(2)
+                Dim result As Object
+                result = bobj.SortMail(dropmailpath, _
+                        "date:", 0, command)
 
-            Dim newDir As String
+                Dim newDir As String
 
-            ' When SortMail returns something that is not an array, the rule matched nothing and
-            ' nothing moves.
-            If IsArray(result) = True Then
-                Dim i As Integer
-                For i = 0 To UBound(result)
+                ' When SortMail returns something that is not an array, the rule matched nothing and
+                ' nothing moves.
+                If IsArray(result) = True Then
+                    Dim i As Integer
+                    For i = 0 To UBound(result)
 
-                    'ファイルが当てはまった場合
+                        'ファイルが当てはまった場合
 
-                    '移動元パス作成
-                    newDir = System.IO.Path.Combine(dropmailpath, result(i))
+                        '移動元パス作成
+                        newDir = System.IO.Path.Combine(dropmailpath, result(i))
 
-                    '移動先パス作成
-                    node = System.IO.Path.Combine(MailPath, rule(0))
-                    node = System.IO.Path.Combine(node, System.IO.Path.GetFileName(newDir))
+                        '移動先パス作成
+                        node = System.IO.Path.Combine(MailPath, rule(0))
+                        node = System.IO.Path.Combine(node, System.IO.Path.GetFileName(newDir))
 
-                    'ファイル存在確認
-                    Dim fi As New FileInfo(newDir)
-                    ' A file is moved only when the target is free and the source still exists.
-                    ' Otherwise the source is deleted, so a name already present in the target
-                    ' folder loses the source copy.
-                    If File.Exists(node) = False And File.Exists(newDir) = True Then
-                        fi.MoveTo(node)
-                    Else
-                        fi.Delete()
+                        'ファイル存在確認
+                        Dim fi As New FileInfo(newDir)
+                        ' A file is moved only when the target is free and the source still exists.
+                        ' Otherwise the source is deleted, so a name already present in the target
+                        ' folder loses the source copy.
+                        If File.Exists(node) = False And File.Exists(newDir) = True Then
+                            fi.MoveTo(node)
+                        Else
+                            fi.Delete()
+                        End If
+                    Next
+
+                    ' Every match of one rule goes to the same folder, so the last target path names
+                    ' it. Duplicates are dropped so each folder is reindexed only once.
+                    foldername = System.IO.Path.GetDirectoryName(node)
+
+                    Dim tagFlg As Boolean
+                    tagFlg = False
+                    For j As Integer = 0 To arrFolder.Count - 1
+                        If arrFolder(j) = foldername Then tagFlg = True
+                    Next
+                    If tagFlg = False Then
+                        arrFolder.Add(foldername)
                     End If
-                Next
 
-                ' Every match of one rule goes to the same folder, so the last target path names
-                ' it. Duplicates are dropped so each folder is reindexed only once.
-                foldername = System.IO.Path.GetDirectoryName(node)
-
-                Dim tagFlg As Boolean
-                tagFlg = False
-                For j As Integer = 0 To arrFolder.Count - 1
-                    If arrFolder(j) = foldername Then tagFlg = True
-                Next
-                If tagFlg = False Then
-                    arrFolder.Add(foldername)
                 End If
 
-            End If
-
-        End While
-        objStreamReader.Close()
+            End While
+        Finally
+            objStreamReader.Close()
+        End Try
 
         Dim intFori As Integer
         ' Indexes are rebuilt after all rules run: the source box once, then each distinct target
