@@ -15,12 +15,12 @@ Partial Public Class frmMain
         Dim HtmlTail As String
 
         HtmlText = System.Text.RegularExpressions.Regex.Replace(Me.HtmlText, _
-                                    "((s?https?://[-_.!~*'()a-zA-Z0-9;/?:@&=+$,%#]+))", _
+                                    "((s?https?://(?:(?!&(?!amp;)#?\w+;)[-_.!~*'()a-zA-Z0-9;/?:@&=+$,%#])+))", _
                                     "<a href='$1' target='_blank'>$1</a>", _
                                     System.Text.RegularExpressions.RegexOptions.Multiline)
 
         Dim regex_string As String
-        regex_string = "s?https?://[-_.!~*'()a-zA-Z0-9;/?:@&=+$,%#]+"
+        regex_string = "s?https?://(?:(?!&(?!amp;)#?\w+;)[-_.!~*'()a-zA-Z0-9;/?:@&=+$,%#])+"
         Dim match_link As System.Text.RegularExpressions.MatchCollection = _
             System.Text.RegularExpressions.Regex.Matches(Me.HtmlText, regex_string, _
             System.Text.RegularExpressions.RegexOptions.Multiline)

@@ -18,7 +18,7 @@ Date: Sat, 5 Mar 2010 14:07:09 +0900
 Content-Type: text/plain; charset=UTF-8
 Content-Transfer-Encoding: base64
 
-" & Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes("今日は晴れ" & ChrW(&HE63E) & " a<b & c" & vbCrLf & "http://example.com/" & vbCrLf)) & vbLf
+" & Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes("今日は晴れ" & ChrW(&HE63E) & " a<b & c" & vbCrLf & "http://example.com/" & vbCrLf & "<http://example.com/a>" & vbCrLf)) & vbLf
 
     ' HTML の本文が cid: で画像を指し、添付は画像とテキストの2つ
     Friend Const PhotoMail As String = "From: hanako@example.jp
@@ -43,6 +43,15 @@ Content-Disposition: attachment; filename=""memo.txt""
 
 memo
 --b1--
+"
+
+    ' HTML の本文にスクリプトとイベント属性 (IE の innerHTML と同じく大文字のタグ)
+    Private Const ScriptMail As String = "From: jiro@example.jp
+Subject: script
+Date: Mon, 7 Mar 2010 09:00:00 +0900
+Content-Type: text/html; charset=Shift_JIS
+
+<P ONCLICK=""alert(2)"">見出し</P><SCRIPT>alert(1)</SCRIPT>
 "
 
     ' 受信箱にメールを置き、インデックスを再構築して受信箱を開く
@@ -75,13 +84,15 @@ memo
     <Fact>
     Public Sub ReadMailShowsHeaderBodyEmojiAndCidImage()
         Run(Sub()
-                Dim f = StartWithMails(TextMail, PhotoMail)
+                Dim f = StartWithMails(TextMail, PhotoMail, ScriptMail)
                 ShowMail(f, 0)
                 Assert.Contains("差出人: taro@docomo.ne.jp    宛先: me@example.jp", f.RichTextBox2.Text)
                 Assert.Contains("件名: 晴れ    日時: Sat, 5 Mar 2010 14:07:09 +0900", f.RichTextBox2.Text)
                 Dim html = HtmlFile()
                 Assert.Contains("今日は晴れ<img src='" & Path.Combine(ExePath, "html") & "\images\f89f.gif'> a&lt;b &amp; c", html)
                 Assert.Contains("<a href='http://example.com/' target='_blank'>http://example.com/</a>", html)
+                ' 山括弧で囲んだ URL: 閉じ括弧 (&gt;) はリンクに入らない
+                Assert.Contains("&lt;<a href='http://example.com/a' target='_blank'>http://example.com/a</a>&gt;", html)
                 Assert.Contains("今日は晴れ a<b & c", ViewText(f))
                 ' Ctrl pressed in the list and released in a dialog (Ctrl+O): the next mail still shows.
                 CallPrivate(f, "ListView1_KeyDown", f.ListView1, New KeyEventArgs(Keys.ControlKey))
@@ -89,6 +100,11 @@ memo
                 Assert.Equal({"photo.jpg", "memo.txt"}, f.ListView2.Items.Cast(Of ListViewItem).Select(Function(it) it.Text).ToArray())
                 Assert.Contains("<p>写真です</p><img src=""" & Path.Combine(ExePath, "mail", "attach", "temp", "photo.jpg") & """>", HtmlFile())
                 Assert.Contains("写真です", ViewText(f))
+                ' HTML の本文のスクリプトとイベント属性は、ブラウザが大文字で返しても止める
+                ShowMail(f, 2)
+                html = HtmlFile()
+                Assert.Contains("<noscript>alert(1)</noscript>", html)
+                Assert.Contains("<P noONCLICK=""alert(2)"">", html)
                 f.Close()
             End Sub)
     End Sub
