@@ -168,12 +168,12 @@ Public Class frmAddEdit
             ' Empty lines and lines starting with # are skipped.
             If buf <> "" And Mid(buf, 1, 1) <> "#" Then
                 ' Each line is "address,name". A name containing a comma is cut at that comma, and
-                ' a line with no comma raises an index error because strArray(1) does not exist.
+                ' a line with no comma gives the address with an empty name.
                 strArray = Split(buf, ",")
                 ' j counts only rows actually added, so Items(j) is the row just added. j must
                 ' advance only inside this If.
                 ListView1.Items.Add(New ListViewItem(New String() {""}))
-                ListView1.Items(j).SubItems.Add(strArray(1)) '名前
+                ListView1.Items(j).SubItems.Add(If(UBound(strArray) > 0, strArray(1), "")) '名前
                 ListView1.Items(j).SubItems.Add(strArray(0)) 'アドレス
                 svAddType = addTypeGet(strArray(0))
                 If svAddType = "cell" Then
@@ -190,8 +190,11 @@ Public Class frmAddEdit
         End While
         reader.Close()
         ListView1.EndUpdate() 'ロックを解除する
-        ' Only the first row is selected on open, when there is one.
-        If ListView1.Items.Count > 0 Then ListView1.Items(0).Selected = True
+        ' Only the first row is selected and focused on open, when there is one.
+        If ListView1.Items.Count > 0 Then
+            ListView1.Items(0).Selected = True
+            ListView1.Items(0).Focused = True
+        End If
         StatusBarPanel2.Text = ListView1.Items.Count & " 件　　"
         ' -----------------------------------------------------------------------------------
 
@@ -211,14 +214,10 @@ Public Class frmAddEdit
             Select Case answer
                 Case vbYes
                     Me.menuSave_Click(sender, e)
-                    Me.Close()
                 Case vbNo
-                    Me.Close()
                 Case Else
                     e.Cancel = True
             End Select
-        Else
-            Me.Close()
         End If
 
     End Sub
@@ -326,9 +325,12 @@ JUMP1:
         reader.Close()
         ListView1.EndUpdate() 'ロックを解除する
         If ListView1.Items.Count > 0 Then
-            ' After an import the last row is selected, which is the newest one added if any were.
+            ' After an import only the last row is selected and focused, which is the newest one
+            ' added if any were.
+            ListView1.SelectedItems.Clear()
             ListView1.Items(ListView1.Items.Count - 1).Selected = True
-            ListView1.EnsureVisible(ListView1.SelectedItems(0).Index)
+            ListView1.Items(ListView1.Items.Count - 1).Focused = True
+            ListView1.EnsureVisible(ListView1.Items.Count - 1)
         End If
         StatusBarPanel2.Text = ListView1.Items.Count & " 件　　"
 
@@ -431,6 +433,7 @@ JUMP1:
         objItem = ListView1.FocusedItem
         objItem.SubItems(1).Text = addExecName
         objItem.SubItems(2).Text = addExecAddress
+        objItem.SubItems(3).Text = addTypeGet(addExecAddress)
         objItem.Selected = True
         objItem.Focused = True
         ListView1.EnsureVisible(objItem.Index)
@@ -442,6 +445,8 @@ JUMP1:
             objItem.ImageIndex = 8
         ElseIf svAddType = "email" Then
             objItem.ImageIndex = 9
+        Else
+            objItem.ImageIndex = -1
         End If
 
         ListView1.EndUpdate() 'ロックを解除する
@@ -457,7 +462,7 @@ JUMP1:
         'カーソル直前のアイテムを選択
         For Each i In ListView1.SelectedIndices
             If i > 0 Then
-                pos = i
+                pos = i - 1
             Else
                 pos = 0
             End If

@@ -124,11 +124,11 @@ Partial Public Class frmMain
 
         While sr.Peek() > -1
             fg = sr.ReadLine()
-            ' Each line must be "address,name". A line without a comma has no second element and
-            ' makes the index fail.
+            ' Each line is "address,name". A line without a comma (an empty line too) gives an
+            ' empty name, which the lookups treat as no entry.
             WkTbl = Split(fg, ",")
             AddArray.Add(WkTbl(0))
-            NameArray.Add(WkTbl(1))
+            NameArray.Add(If(UBound(WkTbl) > 0, WkTbl(1), ""))
         End While
         sr.Close()
         addList.Clear()
