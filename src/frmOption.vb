@@ -10,6 +10,7 @@ Public Class frmOption
 #Region "ｸﾗｽ内定数&変数宣言"
     Dim saveSubject As String       '件名にメールの本文を使用する。
     Dim saveSubjectByte As String   '件名に使用するバイト数
+    Dim savePrint() As String       '印刷ヘッダ（キャンセル時に戻す）
     Dim savePath As String          'メールの保存先
     ''' <summary>
     ''' True only after the default button is pressed and before any later colour pick. It makes O.K
@@ -213,6 +214,7 @@ Public Class frmOption
         saveSubject = optSubject
         ' Snapshot compared on O.K to decide whether optReturn is set.
         saveSubjectByte = optSubjectByte
+        savePrint = New String() {optPrintHead, optPrintH1, optPrintH2, optPrintH3, optPrintH4, optPrintH5}
 
         'デフォルトの文字表示色
         '### 色ｶｽﾀﾑ用###############################################################
@@ -307,8 +309,8 @@ Public Class frmOption
                         "Option", "SubjectEdit", "1")
             optSubject = "1"
             SaveSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
-                        "Option", "SubjectByte", txtSubjectByte.Text)
-            optSubjectByte = txtSubjectByte.Text
+                        "Option", "SubjectByte", CStr(optSubjectEdit))
+            optSubjectByte = CStr(optSubjectEdit)
         Else
             SaveSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                         "Option", "SubjectEdit", "0")
@@ -515,8 +517,11 @@ Public Class frmOption
 
 #Region "キャンセル"
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        ' Closes without writing the registry. optPrintHead, optPrintH1-5 and customColorTbl
-        ' already changed by click handlers keep their new values.
+        ' Closes without writing the registry. optPrintHead and optPrintH1-5, changed by the click
+        ' handlers for the preview, get their values from open back; customColorTbl keeps its new
+        ' values.
+        optPrintHead = savePrint(0) : optPrintH1 = savePrint(1) : optPrintH2 = savePrint(2)
+        optPrintH3 = savePrint(3) : optPrintH4 = savePrint(4) : optPrintH5 = savePrint(5)
         Close()
     End Sub
 #End Region
@@ -552,6 +557,7 @@ Public Class frmOption
         Dim scr As New frmSecurity
 
         scr.ShowDialog(Me)
+        scr.Dispose()
 
     End Sub
 #End Region
@@ -632,6 +638,7 @@ Public Class frmOption
         If CheckBox2.Checked Then
             Dim scr As New frmSecurity
             scr.ShowDialog(Me)
+            scr.Dispose()
             ' frmSecurity must set optSecurity to "on" for the tick to stand. Otherwise it is
             ' undone here.
             If optSecurity = "on" Then
