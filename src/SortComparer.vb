@@ -33,6 +33,10 @@ Public Class SortComparer
                 D1 = If(IsDate(SubItem1), CDate(SubItem1), Date.FromOADate(0R))
                 D2 = If(IsDate(SubItem2), CDate(SubItem2), Date.FromOADate(0R))
                 Result = Date.Compare(D1, D2)
+            Case DataTypeEnum.StringIncludedNumber
+                ' Digit runs are padded to one width, so "a2" sorts before "a10".
+                Result = String.Compare(System.Text.RegularExpressions.Regex.Replace(SubItem1, "\d+", Function(m) m.Value.PadLeft(20, "0"c)), _
+                                        System.Text.RegularExpressions.Regex.Replace(SubItem2, "\d+", Function(m) m.Value.PadLeft(20, "0"c)))
         End Select
         If m_SortOrder = SortOrder.Ascending Then
             Return Result
