@@ -196,6 +196,9 @@ Partial Public Class frmMain
 ' list is loaded again.
 Namus:
 		ListView1.EndUpdate()
+		' A failure before the index was opened (no folder selected, or an index another program
+		' holds) leaves nothing to repair, and the current list is kept as without an index.
+		If objR Is Nothing Then Exit Sub
 		objR.Close()
 		MessageBox.Show("インデックス情報に不整合が発生しました。　　" & vbCrLf & _
 		"修復のためにインデックスを再構築します。　　", "インフォメーション", MessageBoxButtons.OK, MessageBoxIcon.Information)
