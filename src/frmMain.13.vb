@@ -34,7 +34,8 @@ Partial Public Class frmMain
         msg = "!重複メール"
 
         ' The duplicate folder is created before any file is read so that conflicting mails
-        ' have somewhere to go. It is removed at the end if it stays empty.
+        ' have somewhere to go. It is removed at the end if it stays empty; one that was already
+        ' there stays.
         folder = System.IO.Path.Combine(TreeView1.SelectedNode.Tag, msg)
 
         Dim newChildNode As TreeNode
@@ -93,7 +94,7 @@ Partial Public Class frmMain
                 If IsArray(mes) = False Then
                     MessageBox.Show(Drop_File(i) & "の読み込み中にエラーが発生しました。　　" & vbCrLf & "読み飛ばして処理を継続します。", "警告", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Else
-                    Dim mailDate As Date
+                    Dim mailDate As Date = Nothing
                     ' A Date value equal to the bare field name "date:" makes the time come
                     ' from the Received header, using the text after the first ';'. If
                     ' Received is also bare, mailDate keeps its default 0001-01-01 00:00:00,
@@ -106,8 +107,12 @@ Partial Public Class frmMain
                             result = Split(outputLine3, ";")
                             mailDate = CDate(PicUpDate(result(1)))
                         End If
-                    Else
+                    ElseIf IsDate(Replace(mes(2), "Date: ", "", 1, 6)) Then
                         mailDate = CDate(Replace(mes(2), "Date: ", "", 1, 6))
+                    Else
+                        ' A Date that cannot be parsed skips the mail with the same warning.
+                        MessageBox.Show(Drop_File(i) & "の読み込み中にエラーが発生しました。　　" & vbCrLf & "読み飛ばして処理を継続します。", "警告", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        Continue For
                     End If
 
                     Dim PstrDate As String
@@ -234,7 +239,7 @@ Partial Public Class frmMain
         If IsArray(Emlfiles) = True Then
             IndexRebuild(folder)
             MessageBox.Show("重複メールは『!重複メール』フォルダに移動しました。　　", "Message From vmgViewer", MessageBoxButtons.OK, MessageBoxIcon.Information)
-        Else
+        ElseIf Not newChildNode Is Nothing Then
             System.IO.Directory.Delete(folder, True)
 
             newChildNode.Remove()
