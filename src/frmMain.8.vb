@@ -20,6 +20,7 @@ Partial Public Class frmMain
         Dim NowCount As Integer
         Dim tmpPath As String
         Dim msg As String
+        Dim targetStream As StreamReader
 
         ' Any runtime error ends the whole import. Files already written stay, and the index is
         ' not rebuilt.
@@ -187,17 +188,21 @@ Partial Public Class frmMain
                 ' When element 2 equals "date:", the code takes the date from Received instead. It
                 ' uses the text after the first ";", so a Received value without ";" raises an
                 ' error that ends the whole import through ErrHander. If neither header applies,
-                ' datestr keeps the previous message's value.
+                ' datestr stays empty and formats as "00010101000000".
+                datestr = Nothing
                 If bobjRes(2) = "date:" Then
                     tmpHead = Replace(bobjRes(3), "Received: ", "", , 10)
                     If tmpHead <> "received:" And tmpHead <> "Received:" Then
                         HeadLine = Split(tmpHead, ";")
                         datestr = PicUpDate(HeadLine(1))
                     End If
-                Else
-                    ' With Option Strict Off the string converts implicitly to Date, and text that
-                    ' cannot be parsed ends the import through ErrHander.
+                ElseIf IsDate(Replace(bobjRes(2), "Date: ", "", , 6)) Then
+                    ' With Option Strict Off the string converts implicitly to Date.
                     datestr = Replace(bobjRes(2), "Date: ", "", , 6)
+                Else
+                    ' A Date that cannot be parsed skips the file with the same warning.
+                    MessageBox.Show(motoFileName & "の読み込み中にエラーが発生しました。　　" & vbNewLine & "読み飛ばして処理を継続します。", "警告", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    GoTo NextItem
                 End If
 
                 deliverdate = Format(datestr, "yyyyMMddHHmmss")
@@ -289,7 +294,6 @@ Partial Public Class frmMain
                 End If
             Else
 
-                Dim targetStream As StreamReader
                 targetStream = New StreamReader(motoFileName, System.Text.Encoding.GetEncoding(932))
                 Dim targetLine As String
 
@@ -369,25 +373,25 @@ Partial Public Class frmMain
                                     End If
                                 End If
 
-                                ' InStr searches the whole lowercased text, so "reply-to:" or a
-                                ' "to:" in the body also counts as present. From is prepended last
-                                ' and therefore ends up first.
-                                If InStr(dataout.ToLower, "to:") = 0 Then
+                                ' InStr looks for the header at the start of a line, so "reply-to:"
+                                ' or a "to:" inside a line does not count as present. From is
+                                ' prepended last and therefore ends up first.
+                                If InStr(vbNewLine & dataout.ToLower, vbNewLine & "to:") = 0 Then
                                     dataout = TmpTo & dataout
                                 End If
 
-                                If InStr(dataout.ToLower, "from:") = 0 Then
+                                If InStr(vbNewLine & dataout.ToLower, vbNewLine & "from:") = 0 Then
                                     dataout = TmpFrom & dataout
                                 End If
                             End If
                         Else
                             ' Other models add vCard addresses regardless of SMS, but only when a
                             ' vCard supplied one.
-                            If InStr(dataout.ToLower, "to:") = 0 AndAlso TmpTo <> "" Then
+                            If InStr(vbNewLine & dataout.ToLower, vbNewLine & "to:") = 0 AndAlso TmpTo <> "" Then
                                 dataout = TmpTo & dataout
                             End If
 
-                            If InStr(dataout.ToLower, "from:") = 0 AndAlso TmpFrom <> "" Then
+                            If InStr(vbNewLine & dataout.ToLower, vbNewLine & "from:") = 0 AndAlso TmpFrom <> "" Then
                                 dataout = TmpFrom & dataout
                             End If
 
@@ -410,18 +414,25 @@ Partial Public Class frmMain
                         '宛先メールID,到着日時を取得するためbobjコンポーネントを使用して一旦TmpPathに出力
                         bobjRes = bobj.ReadMail(tmpPath, "X-JPG-FOLDERNO:from:date:received:nobody:nofile:", AttachFolderPath)
 
-                        ' A message whose result is not an array is dropped without a warning.
+                        ' A message whose result is not an array is skipped with the .eml path's
+                        ' warning.
                         If IsArray(bobjRes) Then
                             'ヘッダ行を抽出して処理
                             '★間のメール送信日時（送信日時ではなくメールの送信者が指定した日付）
+                            datestr = Nothing
                             If bobjRes(2) = "date:" Then
                                 tmpHead = Replace(bobjRes(3), "Received: ", "", , 10)
                                 If tmpHead <> "received:" And tmpHead <> "Received:" Then
                                     HeadLine = Split(tmpHead, ";")
                                     datestr = PicUpDate(HeadLine(1))
                                 End If
-                            Else
+                            ElseIf IsDate(Replace(bobjRes(2), "Date: ", "", , 6)) Then
                                 datestr = Replace(bobjRes(2), "Date: ", "", , 6)
+                            Else
+                                ' A Date that cannot be parsed skips this message, as the .eml path
+                                ' skips its file.
+                                MessageBox.Show(motoFileName & "の読み込み中にエラーが発生しました。　　" & vbNewLine & "読み飛ばして処理を継続します。", "警告", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                Continue Do
                             End If
 
                             deliverdate = Format(datestr, "yyyyMMddHHmmss")
@@ -501,6 +512,8 @@ Partial Public Class frmMain
                                 ' 50-mail trial limit.
                                 ItemCount = ItemCount + 1
                             End If
+                        Else
+                            MessageBox.Show(motoFileName & "の読み込み中にエラーが発生しました。　　" & vbNewLine & "読み飛ばして処理を継続します。", "警告", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         End If
                     Else
                         ' BEGIN:VMSG resets all per-message state, so each message in one .vmg
@@ -582,9 +595,9 @@ Partial Public Class frmMain
                                     If tmpHead = "X-JPG-DIGESTDATA" Then
                                         ' In a digest, the following lines are joined without a
                                         ' separator until BEGIN:VCARD, which is attached after a
-                                        ' CR.
+                                        ' CR, or until the end of the file.
                                         If digestFlg Then
-                                            Do
+                                            Do While targetStream.Peek() > -1
                                                 backupLineTmp = targetStream.ReadLine
                                                 tmpLine = tmpLine + 1
                                                 If backupLineTmp = "BEGIN:VCARD" Then
@@ -608,7 +621,7 @@ Partial Public Class frmMain
                                                 line2 = targetStream.ReadLine
                                                 tmpLine = tmpLine + 1
                                                 targetLine = targetLine & line2
-                                            Loop Until line2.EndsWith("=") = False
+                                            Loop Until line2 Is Nothing OrElse line2.EndsWith("=") = False
                                         End If
                                     End If
                                     If tmpHead = "X-IRMC-TYPE" Then
@@ -750,7 +763,8 @@ NextItem:
         Exit Sub
 ErrHander:
         ' Error 5 is reported as too many selected files. Every other error gets the generic abort
-        ' message, and the progress form is closed in both cases.
+        ' message, and the .vmg being read and the progress form are closed in both cases.
+        If Not targetStream Is Nothing Then targetStream.Close()
         If Err.Number = 5 Then
             msg = "選択されたファイルが多すぎて処理を続行できません。　　" & vbNewLine
             msg = msg & "フォルダを指定して開くか、選択するファイルの数を減らしてやり直して下さい。　　"
