@@ -92,6 +92,25 @@ Content-Transfer-Encoding: quoted-printable
 See you at noon.
 "
 
+    ' ダイジェスト（X-JPG-DIGESTDATA の後に BEGIN:VCARD が来ない）
+    Private Const Digest As String = "BEGIN:VMSG
+VERSION:1.1
+X-IRMC-STATUS:READ
+X-IRMC-BOX:INBOX
+X-JPG-MSGTYPE:DIGEST
+X-JPG-DIGESTDATA:1
+BEGIN:VENV
+BEGIN:VENV
+BEGIN:VBODY
+Date: Sun, 7 Mar 2010 08:00:00 +0900
+
+おはよう
+END:VBODY
+END:VENV
+END:VENV
+END:VMSG
+"
+
     ' Vmg の 2 通目（SMS）だけ
     Private Shared ReadOnly Sms As String = Vmg.Substring(Vmg.LastIndexOf("BEGIN:VMSG"))
 
@@ -116,6 +135,24 @@ See you at noon.
 
     Private Shared Function Column(ByVal f As frmMain, ByVal c As Integer) As String()
         Return f.ListView1.Items.Cast(Of ListViewItem).Select(Function(it) it.SubItems(c).Text).ToArray()
+    End Function
+
+    ' act を走らせ、seconds 秒で終わらなければ打ち切って True を返す（止まった取り込みで
+    ' テストが終わらなくならないように）
+    Private Shared Function WithinSeconds(ByVal seconds As Integer, ByVal act As Action) As Boolean
+        Dim ui = Threading.Thread.CurrentThread
+        Dim cut = False
+        Using New Threading.Timer(Sub()
+                                      cut = True
+                                      ui.Abort()
+                                  End Sub, Nothing, seconds * 1000, Threading.Timeout.Infinite)
+            Try
+                act()
+            Catch ex As Threading.ThreadAbortException
+                Threading.Thread.ResetAbort()
+            End Try
+        End Using
+        Return cut
     End Function
 
     ' ファイル／フォルダの選択画面で OK（開く）を押す
@@ -157,24 +194,30 @@ See you at noon.
     <Fact>
     Public Sub ImportVmgFilesLandInInbox()
         Run(Sub()
-                Dim dir = MakeFiles("phone.vmg", Vmg)
+                ' 2 通の後に、日付に注釈の付いた SMS、日付のない SMS、vCard の続かないダイジェスト
+                Dim dir = MakeFiles("phone.vmg", Vmg & Sms.Replace("09:30:00 +0900", "10:00:00 +0900 (JST)") & Sms.Replace("Date: Sat, 6 Mar 2010 09:30:00 +0900" & vbLf, "").Replace("09012345678", "09011112222") & Digest)
                 Dim f = StartFresh()
                 f.OpenFileDialog1.FileName = Path.Combine(dir, "phone.vmg")
                 OnMessage(DialogResult.No)
                 OnDialog(AddressOf ClickOk)
                 OnMessage(DialogResult.OK)
-                f.menuOpen.PerformClick()
+                ' 日付の読めない 1 通を読み飛ばす警告（打ち切られた取り込みのエラー表示にも答える）
+                OnMessage(DialogResult.OK)
+                OnMessage(DialogResult.OK)
+                Dim cut = WithinSeconds(10, AddressOf f.menuOpen.PerformClick)
+                Assert.False(cut, "取り込みが終わらない")
+                Assert.Equal({"警告: " & Path.Combine(dir, "phone.vmg") & "の読み込み中にエラーが発生しました。　　" & vbCrLf & "読み飛ばして処理を継続します。"}, Messages.Skip(3))
                 Dim mails = Directory.GetFiles(Inbox, "*.eml").Select(Function(m) Path.GetFileName(m)).OrderBy(Function(m) m).ToArray()
-                Assert.Equal({"20100305050709.taro@example.jp.eml", "20100306003000.09012345678@mail.example.eml"}, mails)
+                Assert.Equal({"00010101000000.09011112222@mail.example.eml", "20100305050709.taro@example.jp.eml", "20100306003000.09012345678@mail.example.eml"}, mails)
                 For Each m In mails
                     Dim lines = File.ReadAllLines(Path.Combine(Inbox, m), Sjis)
                     Assert.Equal("Message-Id: " & Path.GetFileNameWithoutExtension(m), lines(0))
                     Assert.Equal("X-vmgViewer-Status: 0", lines(1))
                 Next
-                Assert.Equal(2, File.ReadAllLines(Path.Combine(Inbox, "Folder.idx")).Length)
-                Assert.Equal({"会議", "(No Subject)"}, Column(f, 1))
-                Assert.Equal({"taro@example.jp", "<09012345678>"}, Column(f, 2))
-                Assert.Equal({"Fri, 5 Mar 2010 14:07:09 +0900", "Sat, 6 Mar 2010 09:30:00 +0900"}, Column(f, 4))
+                Assert.Equal(3, File.ReadAllLines(Path.Combine(Inbox, "Folder.idx")).Length)
+                Assert.Equal({"(No Subject)", "会議", "(No Subject)"}, Column(f, 1))
+                Assert.Equal({"<09011112222>", "taro@example.jp", "<09012345678>"}, Column(f, 2))
+                Assert.Equal({"", "Fri, 5 Mar 2010 14:07:09 +0900", "Sat, 6 Mar 2010 09:30:00 +0900"}, Column(f, 4))
                 f.Close()
             End Sub)
     End Sub
@@ -182,7 +225,17 @@ See you at noon.
     <Fact>
     Public Sub ImportEmlFolderDecodesHeadersAndAttachment()
         Run(Sub()
-                Dim f = StartWithMails("a.eml", MailA, "b.eml", MailB)
+                ' c.eml の Date は末尾に注釈 (JST) が付き、日時として読めない
+                Dim f = StartFresh()
+                Dim dir = MakeFiles("a.eml", MailA, "b.eml", MailB, "c.eml", MailB.Replace("hanako", "jiro").Replace("+0900", "+0900 (JST)"))
+                f.FolderBrowserDialog1.SelectedPath = dir
+                OnMessage(DialogResult.Yes)
+                OnDialog(AddressOf ClickOk)
+                OnMessage(DialogResult.OK)
+                OnMessage(DialogResult.OK)
+                f.menuOpen.PerformClick()
+                ' c.eml だけが警告付きで読み飛ばされ、取り込みは続く
+                Assert.Equal({"警告: " & Path.Combine(dir, "c.eml") & "の読み込み中にエラーが発生しました。　　" & vbCrLf & "読み飛ばして処理を継続します。"}, Messages.Skip(3))
                 Assert.Equal({"会議のお知らせ", "お昼ごはん"}, Column(f, 1))
                 Assert.Equal({"山田太郎 <taro@example.jp>", "hanako@example.jp"}, Column(f, 2))
                 Assert.Equal({"写真.jpg", ""}, Column(f, 9))
@@ -208,6 +261,24 @@ See you at noon.
                 Assert.Single(Directory.GetFiles(Path.Combine(Inbox, "!重複メール"), "*.eml"))
                 Assert.Equal(1, File.ReadAllLines(Path.Combine(Inbox, "!重複メール", "Folder.idx")).Length)
                 Assert.Equal({"受信箱", "送信箱", "ごみ箱"}, f.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+
+                ' 空にした !重複メール が残る受信箱へ、b.eml、日付のない c.eml、読めない日付の d.eml
+                Dim dup = f.TreeView1.Nodes(0).Nodes(0).Nodes(0)
+                f.TreeView1.SelectedNode = dup
+                f.menu2SelAll.PerformClick()
+                f.menu2Delete.PerformClick()
+                f.TreeView1.SelectedNode = f.TreeView1.Nodes(0).Nodes(0)
+                dir = MakeFiles("b.eml", MailB, "c.eml", MailA.Replace("Date: Fri, 5 Mar 2010 14:07:09 +0900" & vbLf, ""), "d.eml", MailB.Replace("hanako", "jiro").Replace("+0900", "+0900 (JST)"))
+                OnMessage(DialogResult.OK)
+                OnMessage(DialogResult.OK)
+                data = New DataObject(DataFormats.FileDrop, {"b.eml", "c.eml", "d.eml"}.Select(Function(n) Path.Combine(dir, n)).ToArray())
+                CallPrivate(f, "ListView1_DragDrop", f.ListView1, New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+                ' 日付のない c.eml は b.eml の日付を引き継がず、d.eml は警告して読み飛ばす
+                Assert.Equal({"00010101000000.taro@example.jp.eml", "20100305050709.taro@example.jp.eml", "20100306030000.hanako@example.jp.eml"}, Directory.GetFiles(Inbox, "*.eml").Select(Function(m) Path.GetFileName(m)).OrderBy(Function(m) m))
+                Assert.Equal("警告: " & Path.Combine(dir, "d.eml") & "の読み込み中にエラーが発生しました。　　" & vbCrLf & "読み飛ばして処理を継続します。", Messages.Last())
+                ' 前からあった !重複メール はフォルダもツリーの枝も残る
+                Assert.True(Directory.Exists(Path.Combine(Inbox, "!重複メール")))
+                Assert.Same(dup, f.TreeView1.Nodes(0).Nodes(0).Nodes(0))
                 f.Close()
             End Sub)
     End Sub
@@ -244,6 +315,12 @@ See you at noon.
                 f.TreeView1.SelectedNode = f.TreeView1.Nodes(0).Nodes(0)
                 Assert.Equal({"会議のお知らせ", "お昼ごはん"}, Column(f, 1))
                 Assert.Equal({"656", "352"}, Column(f, 5))
+                ' 送信箱の索引を別のプログラムが開いたまま（読めない）でも、開いて落ちない
+                Using New FileStream(Path.Combine(ExePath, "mail", "!!!送信箱", "Folder.idx"), FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                    f.TreeView1.SelectedNode = f.TreeView1.Nodes(0).Nodes(1)
+                End Using
+                f.TreeView1.SelectedNode = f.TreeView1.Nodes(0).Nodes(0)
+                Assert.Equal({"会議のお知らせ", "お昼ごはん"}, Column(f, 1))
                 f.Close()
             End Sub)
     End Sub
