@@ -8,11 +8,6 @@ Partial Public Class frmMain
     '   Form変数定義
     '------------------------------------------------------
     Dim MainState As String     ' Form 状態
-    ''' <summary>
-    ''' Layout values are held as text and must be converted to numbers before they are applied to
-    ''' the form, for example with Parse, which the System.Int32 import lets the code call
-    ''' unqualified; empty or non-numeric text makes Parse throw.
-    ''' </summary>
     Dim MainX As String         ' Form 位置X
     Dim MainY As String         ' Form 位置Y
     Dim MainHeight As String    ' Form 高さ
@@ -29,10 +24,6 @@ Partial Public Class frmMain
     Dim Col3Width As String
     Dim Col4Width As String
 
-    ''' <summary>
-    ''' The font is kept in parts so a Font can be rebuilt from them. The style is a flag set, so
-    ''' Bold Or Italic is one value.
-    ''' </summary>
     Dim BodyFontName As String
     Dim BodyFontSize As Single
     Dim BodyFontStyle As FontStyle
@@ -56,30 +47,15 @@ Partial Public Class frmMain
     Dim KeyCtrl As Integer
     Dim ViewPass As Integer
 
-    ''' <summary>
-    ''' ArrayList holds Object, so items need a cast when read back.
-    ''' </summary>
     Dim SaveList As New ArrayList
 
-    ''' <summary>
-    ''' Size is a structure, so these fields keep a copy that later resizing of the views does not
-    ''' change.
-    ''' </summary>
     Dim SaveTreeViewSize As Size
     Dim SaveListViewSize As Size
 
     Dim HtmlText As String
     Dim pathTbl As New ArrayList
-    ''' <summary>
-    ''' Color is a structure, so until assigned this holds Color.Empty, not Black.
-    ''' </summary>
     Dim saveColor As System.Drawing.Color
 
-    ''' <summary>
-    ''' Field initialisers run before the constructor body, so this form object exists before
-    ''' InitializeComponent, and one instance serves for the life of the main form unless
-    ''' reassigned.
-    ''' </summary>
     Dim frmRun2 As New frmRun()
 
     Dim saveSeqNo As Integer
@@ -92,10 +68,6 @@ Partial Public Class frmMain
 
     Private components As System.ComponentModel.IContainer
 
-    ''' <summary>
-    ''' WithEvents lets handlers attach through Handles clauses. Assigning a new instance to one of
-    ''' these fields moves those handlers to it, and assigning Nothing detaches them.
-    ''' </summary>
     Friend WithEvents ToolBarButton13 As System.Windows.Forms.ToolBarButton
     Friend WithEvents ToolBarButton14 As System.Windows.Forms.ToolBarButton
     Friend WithEvents ToolBarButton15 As System.Windows.Forms.ToolBarButton
@@ -230,30 +202,16 @@ Partial Public Class frmMain
     Friend WithEvents StatusBar1 As System.Windows.Forms.StatusBar
     Friend WithEvents Splitter3 As System.Windows.Forms.Splitter
 
-    ''' <summary>
-    ''' The thread must be a single-threaded apartment, because the WebBrowser ActiveX controls,
-    ''' drag and drop and the clipboard all rely on COM, which fails or misbehaves on a
-    ''' multithreaded apartment.
-    ''' </summary>
     <STAThread()> _
     Public Shared Sub Main()
         ' Run returns when this form closes, and the process ends when Main returns.
         Application.Run(New frmMain())
     End Sub
 
-    ''' <summary>
-    ''' Every Friend WithEvents control is Nothing until InitializeComponent has run, so no code may
-    ''' touch them before this call.
-    ''' </summary>
     Public Sub New()
         InitializeComponent()
     End Sub
 
-    ''' <summary>
-    ''' Only the managed path releases the components container, since from a finalizer (disposing
-    ''' False) other managed objects may already be gone. The base call then disposes the controls,
-    ''' including the hosted browsers.
-    ''' </summary>
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
