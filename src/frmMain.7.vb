@@ -26,7 +26,6 @@ Partial Public Class frmMain
     Private Sub frmMain_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Closed
 
         Dim i As Integer
-        Dim w_file As String  'ファイルパス用
         Dim w_def As String
         Dim w_idx As String
         Dim w_Sw As StreamWriter
@@ -162,8 +161,6 @@ Partial Public Class frmMain
                 Directory.Delete(FolderName, True)
             Next
 
-            ' ツリーのルートノード
-            Dim w_node_khushu As New TreeNode
             Dim w_parent_khushu As TreeNode
 
             ' ツリービューの現在選択されているノードを作成

@@ -17,7 +17,6 @@ Partial Public Class frmMain
         Dim datestr As Date
         Dim flgSMS As Boolean
         Dim ItemCount As Long
-        Dim NowCount As Integer
         Dim tmpPath As String
         Dim msg As String
         Dim targetStream As StreamReader
@@ -125,11 +124,10 @@ Partial Public Class frmMain
             motoFileName = motoFiles.Item(i)
             Dim targetStreamR As StreamReader
             targetStreamR = New StreamReader(motoFileName, System.Text.Encoding.GetEncoding(932))
-            Dim targetLine As String
 
 
             While targetStreamR.Peek() > -1
-                targetLine = targetStreamR.ReadLine
+                targetStreamR.ReadLine()
                 kazu = kazu + 1
             End While
             targetStreamR.Close()
@@ -148,7 +146,6 @@ Partial Public Class frmMain
         frmRun_Renamed.ProgressBar1.Value = 0
         frmRun_Renamed.Label1.Text = "メールデータをインポートしています．．．" & vbNewLine & vbNewLine & "しばらくお待ち下さいm(_ _)m"
         frmRun_Renamed.Label1.Refresh()
-        NowCount = 1
         For i = 0 To motoFiles.Count - 1
             Dim deliverdate As String
             Dim HeadLine() As String
@@ -304,9 +301,6 @@ Partial Public Class frmMain
 
                 Dim dataout As String
                 dataout = ""
-
-                Dim tmpLine2 As Integer
-                tmpLine2 = 0
 
                 tmpPath = IO.Path.Combine(MailPath, "temp.tmp")
 
@@ -519,10 +513,7 @@ Partial Public Class frmMain
                         ' BEGIN:VMSG resets all per-message state, so each message in one .vmg
                         ' becomes its own file.
                         If targetLine = "BEGIN:VMSG" Then
-                            NowCount = NowCount + 1
-
                             dataout = ""
-                            tmpLine2 = 0
                             MessageIDFlg = False
                             XstatusFlg = False
                             VCardCounter = 0
