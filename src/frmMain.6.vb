@@ -12,9 +12,6 @@ Partial Public Class frmMain
 		Dim optMail As String
 		Dim optRegCode As String
 
-		Dim asize As System.Drawing.Size
-		Dim apaint As System.Drawing.Point
-
 		Dim optsvC As Integer
 
 
@@ -42,13 +39,9 @@ Partial Public Class frmMain
 		'------------------------------------
 		'2重起動チェック
 		'------------------------------------
-		Dim procs As Integer
-		Dim cprocs As String
-		cprocs = Process.GetCurrentProcess().ProcessName
 		' The process list includes this copy, so an upper bound above 0 means another one is
 		' running. Two copies give 2 entries and an upper bound of 1.
-		procs = Process.GetProcessesByName(cprocs).GetUpperBound(0)
-		If procs > 0 Then
+		If Process.GetProcessesByName(Process.GetCurrentProcess().ProcessName).GetUpperBound(0) > 0 Then
 			MessageBox.Show("vmgViewerは既に起動しています。　　", "インフォメーション", MessageBoxButtons.OK, MessageBoxIcon.Information)
 			End
 		End If
@@ -166,23 +159,17 @@ Partial Public Class frmMain
 		' the designer sizes. The string values are converted implicitly, so they must be numeric.
 		If MainX <> "" Then
 
-			apaint = New System.Drawing.Point(MainX,
+			Location = New System.Drawing.Point(MainX,
 			MainY)
-			Location = apaint
 
-			asize = New System.Drawing.Size(MainWidth,
+			Size = New System.Drawing.Size(MainWidth,
 								MainHeight)
 
-			Size = asize
-
-			asize = New System.Drawing.Size(TreeWidth,
+			TreeView1.Size = New System.Drawing.Size(TreeWidth,
 							TreeHeight)
 
-			TreeView1.Size = asize
-			asize = New System.Drawing.Size(ListWidth,
+			ListView1.Size = New System.Drawing.Size(ListWidth,
 							ListHeight)
-
-			ListView1.Size = asize
 			ListView1.Columns(0).Width = Col0Width
 			ListView1.Columns(1).Width = Col1Width
 			ListView1.Columns(2).Width = Col2Width
@@ -516,9 +503,7 @@ Partial Public Class frmMain
 		For Each parent In TreeView1.Nodes(0).Nodes
 
 
-			temp = parent.Text
-
-			Select Case temp
+			Select Case parent.Text
 
 				Case "!!!受信箱"
 					parent.Text = "受信箱"

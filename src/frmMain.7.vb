@@ -34,7 +34,6 @@ Partial Public Class frmMain
         Dim gomibako As String             ' ごみ箱のパス
         Dim FolderName As String           ' 検索結果取得用
 
-        Dim tempStr As String
         Dim TempPath As String
 
         Dim w_Sr As StreamReader
@@ -111,8 +110,7 @@ Partial Public Class frmMain
 
         ' Saves major.minor followed by only the first digit of the build number, e.g. 2.3 build
         ' 41 gives "2.34".
-        tempStr = CStr(FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).FileMajorPart) + "." + CStr(FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).FileMinorPart) + Mid$(CStr(FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).FileBuildPart), 1, 1)
-        SaveSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Settings", "Version", tempStr)
+        SaveSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Settings", "Version", CStr(FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).FileMajorPart) + "." + CStr(FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).FileMinorPart) + Mid$(CStr(FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).FileBuildPart), 1, 1))
 
         'テンポラリ領域をクリア
         HtmlClear()
@@ -161,12 +159,8 @@ Partial Public Class frmMain
                 Directory.Delete(FolderName, True)
             Next
 
-            Dim w_parent_khushu As TreeNode
-
             ' ツリービューの現在選択されているノードを作成
             nodeSearch(TreeView1.Nodes(0), "vmgViewer\ごみ箱")
-            ' nodeSearch leaves its result in mySelectedNode, which is read right after the call.
-            w_parent_khushu = mySelectedNode
 
             ' 削除による移動フォルダの検索結果取得用
             Dim FolderNames As New ArrayList   ' 検索結果取得配列
@@ -176,7 +170,8 @@ Partial Public Class frmMain
             ' 移動フォルダの検索結果取得用
             FolderNames.Clear()
 
-            DefTblGene(w_parent_khushu, FolderNames)
+            ' nodeSearch above left the trash node in mySelectedNode.
+            DefTblGene(mySelectedNode, FolderNames)
 
             For i = 0 To FolderNames.Count - 1
 

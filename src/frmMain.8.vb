@@ -676,9 +676,7 @@ Partial Public Class frmMain
                                     Else
                                         'trans文字列に変換する文字列が含まれている場合、nameダブルクォート処理を施す
                                         If InStr(targetLine, "name==?") > 0 Then
-                                            Dim tmpName As String
-                                            tmpName = "name=" & Chr(34) & "=?"
-                                            targetLine = Replace(targetLine, "name==?", tmpName)
+                                            targetLine = Replace(targetLine, "name==?", "name=" & Chr(34) & "=?")
                                             targetLine = targetLine & Chr(34)
                                         End If
                                         'Content-Type: image/jpeg;以外の宣言が出たらtransフラグを解除する

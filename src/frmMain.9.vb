@@ -46,12 +46,8 @@ Partial Public Class frmMain
         '格納変数をクリア
         SaveList.Clear()
 
-        'フォルダを変数に格納
-        Dim path As String
-        path = TreeView1.SelectedNode.Tag
-
         'フォルダ内のメールファイルを検索
-        GetFolderFiles(path, "*.eml", SaveList)
+        GetFolderFiles(TreeView1.SelectedNode.Tag, "*.eml", SaveList)
 
         If SaveFileDialog1.FilterIndex = 1 Then
             SaveFileListVmg(TreeView1.SelectedNode.Tag, strOutput, motoFolderType, 0, "")
@@ -353,11 +349,8 @@ Partial Public Class frmMain
 #Region " 「編集」メニューの設定追加部分 "
 
     Private Sub menuEdit_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles menuEdit.Popup
-        Dim ctl As Control
-        ctl = Me.ActiveControl '現在ｱｸﾃｨﾌﾞなコントロールを見る
-
         ' Select All is enabled only while the control named ListView1 has focus.
-        Select Case ctl.Name
+        Select Case Me.ActiveControl.Name '現在ｱｸﾃｨﾌﾞなコントロールを見る
             Case "ListView1"
                 menuSelectAll.Enabled = True
             Case Else
@@ -375,10 +368,7 @@ Partial Public Class frmMain
 
     '全て選択メニュー
     Private Sub menuSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuSelectAll.Click
-        Dim ctl As Control
-        ctl = Me.ActiveControl 'ｱｸﾃｨﾌﾞなコントロールを見る
-
-        Select Case ctl.Name
+        Select Case Me.ActiveControl.Name 'ｱｸﾃｨﾌﾞなコントロールを見る
             Case "ListView1"
                 menu2SelAll_Click(sender, e)   'ListViewならすべてを選択する
         End Select
@@ -680,10 +670,7 @@ Partial Public Class frmMain
         ListView1.Focus()
 
         '設定ファイル：アップデートをOFFにする
-        Dim strPath As String
-
-        strPath = System.IO.Path.Combine(MailPath, "mail.ini")
-        Dim sr As New System.IO.StreamWriter(strPath, False, System.Text.Encoding.GetEncoding(932))
+        Dim sr As New System.IO.StreamWriter(System.IO.Path.Combine(MailPath, "mail.ini"), False, System.Text.Encoding.GetEncoding(932))
         sr.WriteLine(0)
         sr.WriteLine(3)
         sr.Close()
@@ -695,11 +682,9 @@ Partial Public Class frmMain
 
     'ヘルプ機能
     Private Sub menuHelp2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuHelp2.Click
-        Dim filPath As String
-        filPath = System.IO.Path.Combine(execPath, "vmgViewer.chm")
         ' The help file opens through its shell file association from the program folder (the
         ' shell's open, as the attachment list's fallback uses; Mono's Process.Start opens no file).
-        ShellExecute(Me.Handle, "open", filPath, Nothing, execPath, 1)
+        ShellExecute(Me.Handle, "open", System.IO.Path.Combine(execPath, "vmgViewer.chm"), Nothing, execPath, 1)
 
     End Sub
 
