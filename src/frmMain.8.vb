@@ -78,13 +78,13 @@ Partial Public Class frmMain
         ' カーソルを砂時計にする
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
-        Dim frmRun_Renamed As frmRun
+        Dim frmRun1 As frmRun
 
-        frmRun_Renamed = New frmRun
-        frmRun_Renamed.Show()
-        frmRun_Renamed.Refresh()
-        frmRun_Renamed.Label1.Text = "読み込むファイルを特定しています．．．" & vbNewLine & vbNewLine & "しばらくお待ち下さいm(_ _)m"
-        frmRun_Renamed.Label1.Refresh()
+        frmRun1 = New frmRun
+        frmRun1.Show()
+        frmRun1.Refresh()
+        frmRun1.Label1.Text = "読み込むファイルを特定しています．．．" & vbNewLine & vbNewLine & "しばらくお待ち下さいm(_ _)m"
+        frmRun1.Label1.Refresh()
         'フォルダの場合は取り込むファイルを特定する
         If target = "folder" Then
             GetAllFiles(FolderBrowserDialog1.SelectedPath, "*.vmg", motoFiles)
@@ -93,26 +93,26 @@ Partial Public Class frmMain
             For i = 0 To OpenFileDialog1.FileNames.Length - 1
                 ' Progress here is i / count * 100, so 3 of 10 files shows 30. The loop never
                 ' reaches 100, so 100 is set after it.
-                frmRun_Renamed.ProgressBar1.Value = Int(i / OpenFileDialog1.FileNames.Length * 100)
-                frmRun_Renamed.Label2.Text = frmRun_Renamed.ProgressBar1.Value
-                frmRun_Renamed.ProgressBar1.Refresh()
-                frmRun_Renamed.Label2.Refresh()
-                frmRun_Renamed.Refresh()
+                frmRun1.ProgressBar1.Value = Int(i / OpenFileDialog1.FileNames.Length * 100)
+                frmRun1.Label2.Text = frmRun1.ProgressBar1.Value
+                frmRun1.ProgressBar1.Refresh()
+                frmRun1.Label2.Refresh()
+                frmRun1.Refresh()
 
                 motoFiles.Add(OpenFileDialog1.FileNames(i))
 
             Next
-            frmRun_Renamed.ProgressBar1.Value = 100
-            frmRun_Renamed.Label2.Text = frmRun_Renamed.ProgressBar1.Value
-            frmRun_Renamed.ProgressBar1.Refresh()
-            frmRun_Renamed.Label2.Refresh()
-            frmRun_Renamed.Refresh()
+            frmRun1.ProgressBar1.Value = 100
+            frmRun1.Label2.Text = frmRun1.ProgressBar1.Value
+            frmRun1.ProgressBar1.Refresh()
+            frmRun1.Label2.Refresh()
+            frmRun1.Refresh()
         End If
 
 
         ' With no files found, nothing is imported and the index is not rebuilt.
         If motoFiles.Count = 0 Then
-            frmRun_Renamed.Close()
+            frmRun1.Close()
             Exit Sub
         End If
 
@@ -143,9 +143,9 @@ Partial Public Class frmMain
         ItemCount = mailFiles.Count
 
 
-        frmRun_Renamed.ProgressBar1.Value = 0
-        frmRun_Renamed.Label1.Text = "メールデータをインポートしています．．．" & vbNewLine & vbNewLine & "しばらくお待ち下さいm(_ _)m"
-        frmRun_Renamed.Label1.Refresh()
+        frmRun1.ProgressBar1.Value = 0
+        frmRun1.Label1.Text = "メールデータをインポートしています．．．" & vbNewLine & vbNewLine & "しばらくお待ち下さいm(_ _)m"
+        frmRun1.Label1.Refresh()
         For i = 0 To motoFiles.Count - 1
             Dim deliverdate As String
             Dim HeadLine() As String
@@ -167,11 +167,11 @@ Partial Public Class frmMain
 
             motoFileName = motoFiles.Item(i)
             If Path.GetExtension(motoFileName).ToLower = ".eml" Then
-                frmRun_Renamed.ProgressBar1.Value = Int((i + 1) / motoFiles.Count * 100)
-                frmRun_Renamed.Label2.Text = frmRun_Renamed.ProgressBar1.Value
-                frmRun_Renamed.ProgressBar1.Refresh()
-                frmRun_Renamed.Label2.Refresh()
-                frmRun_Renamed.Refresh()
+                frmRun1.ProgressBar1.Value = Int((i + 1) / motoFiles.Count * 100)
+                frmRun1.Label2.Text = frmRun1.ProgressBar1.Value
+                frmRun1.ProgressBar1.Refresh()
+                frmRun1.Label2.Refresh()
+                frmRun1.Refresh()
 
                 'ヘッダ行を抽出して処理
                 '★間のメール送信日時（送信日時ではなくメールの送信者が指定した日付）
@@ -330,15 +330,15 @@ Partial Public Class frmMain
                     targetLine = targetStream.ReadLine()
                     tmpLine = tmpLine + 1
 
-                    frmRun_Renamed.ProgressBar1.Value = Int(tmpLine / kazu * 100)
+                    frmRun1.ProgressBar1.Value = Int(tmpLine / kazu * 100)
 
                     ' The label and bar are redrawn only when the integer percentage changes,
                     ' which limits repaints per line.
-                    If progvalue <> frmRun_Renamed.ProgressBar1.Value Then
-                        frmRun_Renamed.Label2.Text = frmRun_Renamed.ProgressBar1.Value
-                        frmRun_Renamed.ProgressBar1.Refresh()
-                        frmRun_Renamed.Label2.Refresh()
-                        progvalue = frmRun_Renamed.ProgressBar1.Value
+                    If progvalue <> frmRun1.ProgressBar1.Value Then
+                        frmRun1.Label2.Text = frmRun1.ProgressBar1.Value
+                        frmRun1.ProgressBar1.Refresh()
+                        frmRun1.Label2.Refresh()
+                        progvalue = frmRun1.ProgressBar1.Value
                     End If
 
                     If targetLine = "END:VBODY" Then
@@ -714,12 +714,12 @@ NextItem:
         Next
 
 
-        frmRun_Renamed.ProgressBar1.Value = 100
-        frmRun_Renamed.Label2.Text = frmRun_Renamed.ProgressBar1.Value
-        frmRun_Renamed.ProgressBar1.Refresh()
-        frmRun_Renamed.Label2.Refresh()
-        frmRun_Renamed.Label1.Text = "インデックスを作成しています．．．" & vbNewLine & vbNewLine & "しばらくお待ち下さいm(_ _)m"
-        frmRun_Renamed.Label1.Refresh()
+        frmRun1.ProgressBar1.Value = 100
+        frmRun1.Label2.Text = frmRun1.ProgressBar1.Value
+        frmRun1.ProgressBar1.Refresh()
+        frmRun1.Label2.Refresh()
+        frmRun1.Label1.Text = "インデックスを作成しています．．．" & vbNewLine & vbNewLine & "しばらくお待ち下さいm(_ _)m"
+        frmRun1.Label1.Refresh()
 
         Dim fileOBJ As IO.FileInfo
         If File.Exists(tmpPath) Then
@@ -738,8 +738,8 @@ NextItem:
         TreeView1.Refresh()
         sub_ListView()
 
-        frmRun_Renamed.Label1.Text = "振り分け処理を実行しています．．．" & vbNewLine & vbNewLine & "しばらくお待ち下さいm(_ _)m"
-        frmRun_Renamed.Label1.Refresh()
+        frmRun1.Label1.Text = "振り分け処理を実行しています．．．" & vbNewLine & vbNewLine & "しばらくお待ち下さいm(_ _)m"
+        frmRun1.Label1.Refresh()
 
         ' Automatic sorting runs only when optAutoFilter is "1", by calling the menu handler with
         ' the same sender and e.
@@ -748,7 +748,7 @@ NextItem:
 
         End If
 
-        frmRun_Renamed.Close()
+        frmRun1.Close()
         Exit Sub
 ErrHander:
         ' Error 5 is reported as too many selected files. Every other error gets the generic abort
@@ -765,7 +765,7 @@ ErrHander:
             MessageBox.Show(msg, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
 
-        frmRun_Renamed.Close()
+        frmRun1.Close()
     End Sub
 
 End Class
