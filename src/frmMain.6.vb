@@ -48,8 +48,8 @@ Partial Public Class frmMain
 		Dim myMailPath As String
 
 		Dim i As Integer
-		Dim f As Boolean
-		f = True
+		Dim mailFolderExisted As Boolean
+		mailFolderExisted = True
 		'------------------------------------
 		'emrテスト開始
 		'------------------------------------
@@ -423,9 +423,9 @@ Partial Public Class frmMain
 		HtmlClear()
 		' メールフォルダーの存在を確認
 		If Dir(MailPath, FileAttribute.Directory) = "" Then
-			' f = False marks a mail store created during this start. The version upgrade check
-			' reads it.
-			f = False
+			' mailFolderExisted = False marks a mail store created during this start. The version
+			' upgrade check reads it.
+			mailFolderExisted = False
 
 			' 存在しなければ初期化
 			MkDir(MailPath)
@@ -627,8 +627,9 @@ Partial Public Class frmMain
 		Show()
 
 		' Versions are compared as strings, so a missing version ("0.00") is below "1.32". A mail
-		' folder created during this start cleared f, so the index rebuild is skipped for it.
-		If prgVersion < "1.32" And f Then
+		' folder created during this start cleared mailFolderExisted, so the index rebuild is
+		' skipped for it.
+		If prgVersion < "1.32" And mailFolderExisted Then
 
 			MessageBox.Show("Ver.1.32よりインデックス構造を一部変更していますので、　　" & vbCr & "これよりインデックスの再構築を行います。　　", "インフォメーション", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
 

@@ -98,7 +98,7 @@ Partial Public Class frmMain
 
             ' This counts only the folders that held mail. Empty folders are skipped without
             ' advancing the index passed to SaveFileListVmg.
-            Dim itmp As Integer = 0
+            Dim folderCount As Integer = 0
 
             For intRec = 0 To aryPath.Count - 1
 
@@ -110,11 +110,11 @@ Partial Public Class frmMain
 
                 If SaveList.Count > 0 Then
                     strRes = ""
-                    SaveFileListVmg(aryPath(intRec), strOutput, aryType(intRec), itmp, strRes)
+                    SaveFileListVmg(aryPath(intRec), strOutput, aryType(intRec), folderCount, strRes)
                     ' A result of "cancel" ends the whole export, and the remaining folders are
                     ' not saved.
                     If strRes = "cancel" Then Exit Sub
-                    itmp += 1
+                    folderCount += 1
                 End If
             Next
         Else
@@ -180,7 +180,7 @@ Partial Public Class frmMain
             '全フォルダを変数に格納
             Call tagSet(TreeView1.Nodes(0).Nodes(0), aryPath, aryType)
 
-            Dim itmp As Integer = 0
+            Dim folderCount As Integer = 0
             For intRec = 0 To aryPath.Count - 1
                 '格納変数をクリア
                 SaveList.Clear()
@@ -191,10 +191,10 @@ Partial Public Class frmMain
                 If SaveList.Count > 0 Then
                     strRes = ""
 
-                    SaveFileListVmg(aryPath(intRec), strOutput, aryType(intRec), itmp, strRes)
+                    SaveFileListVmg(aryPath(intRec), strOutput, aryType(intRec), folderCount, strRes)
 
                     If strRes = "cancel" Then Exit Sub
-                    itmp += 1
+                    folderCount += 1
                 End If
             Next
         Else
@@ -255,7 +255,7 @@ Partial Public Class frmMain
             '全フォルダを変数に格納
             Call tagSet(TreeView1.Nodes(0).Nodes(1), aryPath, aryType)
 
-            Dim itmp As Integer = 0
+            Dim folderCount As Integer = 0
             For intRec = 0 To aryPath.Count - 1
                 '格納変数をクリア
                 SaveList.Clear()
@@ -266,9 +266,9 @@ Partial Public Class frmMain
                 If SaveList.Count > 0 Then
                     strRes = ""
 
-                    SaveFileListVmg(aryPath(intRec), strOutput, aryType(intRec), itmp, strRes)
+                    SaveFileListVmg(aryPath(intRec), strOutput, aryType(intRec), folderCount, strRes)
                     If strRes = "cancel" Then Exit Sub
-                    itmp += 1
+                    folderCount += 1
 
                 End If
             Next
@@ -523,7 +523,7 @@ Partial Public Class frmMain
         Dim rule As Object
         Dim foldername As String
 
-        Dim node As String
+        Dim dstPath As String
         Dim arrFolder As New ArrayList
 
         'カーソルを砂時計に変える
@@ -560,7 +560,7 @@ Partial Public Class frmMain
                 result = bobj.SortMail(dropmailpath, _
                         "date:", 0, command)
 
-                Dim newDir As String
+                Dim srcPath As String
 
                 ' When SortMail returns something that is not an array, the rule matched nothing and
                 ' nothing moves.
@@ -571,19 +571,19 @@ Partial Public Class frmMain
                         'ファイルが当てはまった場合
 
                         '移動元パス作成
-                        newDir = System.IO.Path.Combine(dropmailpath, result(i))
+                        srcPath = System.IO.Path.Combine(dropmailpath, result(i))
 
                         '移動先パス作成
-                        node = System.IO.Path.Combine(MailPath, rule(0))
-                        node = System.IO.Path.Combine(node, System.IO.Path.GetFileName(newDir))
+                        dstPath = System.IO.Path.Combine(MailPath, rule(0))
+                        dstPath = System.IO.Path.Combine(dstPath, System.IO.Path.GetFileName(srcPath))
 
                         'ファイル存在確認
-                        Dim fi As New FileInfo(newDir)
+                        Dim fi As New FileInfo(srcPath)
                         ' A file is moved only when the target is free and the source still exists.
                         ' Otherwise the source is deleted, so a name already present in the target
                         ' folder loses the source copy.
-                        If File.Exists(node) = False And File.Exists(newDir) = True Then
-                            fi.MoveTo(node)
+                        If File.Exists(dstPath) = False And File.Exists(srcPath) = True Then
+                            fi.MoveTo(dstPath)
                         Else
                             fi.Delete()
                         End If
@@ -591,7 +591,7 @@ Partial Public Class frmMain
 
                     ' Every match of one rule goes to the same folder, so the last target path names
                     ' it. Duplicates are dropped so each folder is reindexed only once.
-                    foldername = System.IO.Path.GetDirectoryName(node)
+                    foldername = System.IO.Path.GetDirectoryName(dstPath)
 
                     Dim tagFlg As Boolean
                     tagFlg = False
@@ -670,10 +670,10 @@ Partial Public Class frmMain
         ListView1.Focus()
 
         '設定ファイル：アップデートをOFFにする
-        Dim sr As New System.IO.StreamWriter(System.IO.Path.Combine(MailPath, "mail.ini"), False, System.Text.Encoding.GetEncoding(932))
-        sr.WriteLine(0)
-        sr.WriteLine(3)
-        sr.Close()
+        Dim sw As New System.IO.StreamWriter(System.IO.Path.Combine(MailPath, "mail.ini"), False, System.Text.Encoding.GetEncoding(932))
+        sw.WriteLine(0)
+        sw.WriteLine(3)
+        sw.Close()
 
 
         frmRun2.Close()
