@@ -12,7 +12,7 @@ Partial Public Class frmMain
 		Dim optMail As String
 		Dim optRegCode As String
 
-		Dim optsvC As Integer
+		Dim markColumn As Integer
 
 
 		Dim sr As StreamReader
@@ -571,19 +571,19 @@ Partial Public Class frmMain
 
 			sr.Close()
 
-			optsvC = listViewItemSorter.Column
+			markColumn = listViewItemSorter.Column
 
 			' Sort columns 10 and 11 have no header of their own, so their mark goes on headers 0
 			' and 5. svColumn keeps the unmapped value.
-			If optsvC = 10 Then optsvC = 0
-			If optsvC = 11 Then optsvC = 5
+			If markColumn = 10 Then markColumn = 0
+			If markColumn = 11 Then markColumn = 5
 
 			svColumn = listViewItemSorter.Column
 
 
 			For i = 0 To 5
 
-				If i = optsvC Then
+				If i = markColumn Then
 					' Order 1 adds ▲ and order 2 adds ▼. Any other order, such as the default 0,
 					' adds no mark. Headers after the first get a full-width space before the
 					' mark.

@@ -14,7 +14,7 @@ Partial Public Class frmMain
         Dim resp As Integer
         Dim target As String
         Dim kana As String
-        Dim datestr As Date
+        Dim mailDate As Date
         Dim flgSMS As Boolean
         Dim ItemCount As Long
         Dim tmpPath As String
@@ -185,24 +185,24 @@ Partial Public Class frmMain
                 ' When element 2 equals "date:", the code takes the date from Received instead. It
                 ' uses the text after the first ";", so a Received value without ";" raises an
                 ' error that ends the whole import through ErrHander. If neither header applies,
-                ' datestr stays empty and formats as "00010101000000".
-                datestr = Nothing
+                ' mailDate stays empty and formats as "00010101000000".
+                mailDate = Nothing
                 If bobjRes(2) = "date:" Then
                     tmpHead = Replace(bobjRes(3), "Received: ", "", , 10)
                     If tmpHead <> "received:" And tmpHead <> "Received:" Then
                         HeadLine = Split(tmpHead, ";")
-                        datestr = PicUpDate(HeadLine(1))
+                        mailDate = PicUpDate(HeadLine(1))
                     End If
                 ElseIf IsDate(Replace(bobjRes(2), "Date: ", "", , 6)) Then
                     ' With Option Strict Off the string converts implicitly to Date.
-                    datestr = Replace(bobjRes(2), "Date: ", "", , 6)
+                    mailDate = Replace(bobjRes(2), "Date: ", "", , 6)
                 Else
                     ' A Date that cannot be parsed skips the file with the same warning.
                     MessageBox.Show(motoFileName & "の読み込み中にエラーが発生しました。　　" & vbNewLine & "読み飛ばして処理を継続します。", "警告", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     GoTo NextItem
                 End If
 
-                deliverdate = Format(datestr, "yyyyMMddHHmmss")
+                deliverdate = Format(mailDate, "yyyyMMddHHmmss")
                 deliveraddress = PicUpAddress(bobjRes(1))
 
                 If InStr(deliveraddress, "@") = 0 Then
@@ -413,15 +413,15 @@ Partial Public Class frmMain
                         If IsArray(bobjRes) Then
                             'ヘッダ行を抽出して処理
                             '★間のメール送信日時（送信日時ではなくメールの送信者が指定した日付）
-                            datestr = Nothing
+                            mailDate = Nothing
                             If bobjRes(2) = "date:" Then
                                 tmpHead = Replace(bobjRes(3), "Received: ", "", , 10)
                                 If tmpHead <> "received:" And tmpHead <> "Received:" Then
                                     HeadLine = Split(tmpHead, ";")
-                                    datestr = PicUpDate(HeadLine(1))
+                                    mailDate = PicUpDate(HeadLine(1))
                                 End If
                             ElseIf IsDate(Replace(bobjRes(2), "Date: ", "", , 6)) Then
-                                datestr = Replace(bobjRes(2), "Date: ", "", , 6)
+                                mailDate = Replace(bobjRes(2), "Date: ", "", , 6)
                             Else
                                 ' A Date that cannot be parsed skips this message, as the .eml path
                                 ' skips its file.
@@ -429,7 +429,7 @@ Partial Public Class frmMain
                                 Continue Do
                             End If
 
-                            deliverdate = Format(datestr, "yyyyMMddHHmmss")
+                            deliverdate = Format(mailDate, "yyyyMMddHHmmss")
                             deliveraddress = PicUpAddress(bobjRes(1))
 
                             If InStr(deliveraddress, "@") = 0 Then
