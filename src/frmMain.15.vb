@@ -15,16 +15,15 @@ Partial Public Class frmMain
 
         Dim strTempDir As String
 
-        Dim lngI, lngJ, lngK, lngP As Integer	'ループカウンタ
+        Dim lngI, lngJ, lngK As Integer	'ループカウンタ
         Dim strTemp As String	'作業変数
         Dim blnKanji As Boolean	'漢字コードの有無
 
         Dim strBody As String				'本文
         Dim varEmlfile As Object			'メールファイル
         Dim strEmlfile As String			'メールファイル
-        Dim varA, varBodyA, varSplitA As Object '空メール検索用変数
+        Dim varA, varBodyA As Object '空メール検索用変数
         Dim strSubjectA As String			'空メール検索用変数
-        Dim strRes As String					'ファイルからの読み込み
         ' Eleven tab-separated fields per index line: 0 read flag, 1 subject, 2 from, 3 date, 4
         ' size, 5 message-id, 6 folder no, 7 recipient, 8 status, 9 attachments, 10 content type.
         Dim strFields(10) As String				'フィールドデータ
