@@ -27,17 +27,13 @@ Partial Public Class frmMain
         ' Eleven tab-separated fields per index line: 0 read flag, 1 subject, 2 from, 3 date, 4
         ' size, 5 message-id, 6 folder no, 7 recipient, 8 status, 9 attachments, 10 content type.
         Dim strFields(10) As String				'フィールドデータ
-        Dim strField As String					'フィールドデータ作業
         Dim strCheck As String
 
         'インデックスファイルを新規作成
         'データファイルを書けるようにする
-        Dim RebuildFile As String
-        RebuildFile = RebuildFolder
-        RebuildFile = Path.Combine(RebuildFile, "Folder.idx")
         ' Code page 932 is Shift_JIS, and False truncates the file, so the old index is gone from
         ' here on, even if no mail is found below.
-        Dim sw As New StreamWriter(RebuildFile, False, Encoding.GetEncoding(932))
+        Dim sw As New StreamWriter(Path.Combine(RebuildFolder, "Folder.idx"), False, Encoding.GetEncoding(932))
 
         Emlfiles = Nothing
         Emlfiles = bobj.SortMail(RebuildFolder, "message-id:")
@@ -260,11 +256,8 @@ Partial Public Class frmMain
                         strFields(10) = "attach"
                     End If
 
-                    '行編集
-                    strField = Join(strFields, vbTab)
-
                     'データファイルに１行書き加える
-                    sw.WriteLine(strField)
+                    sw.WriteLine(Join(strFields, vbTab))
                 End If
             Next lngJ
         Finally
@@ -289,11 +282,8 @@ Partial Public Class frmMain
             ' attach and temp hold attachment and work files, not mail, so they are not shown as
             ' folders.
             If dir.Name <> "attach" AndAlso dir.Name <> "temp" Then
-                Dim strFoleName As String   '作業変数
-
                 Dim nodeSub As TreeNode '作業変数
-                strFoleName = dir.Name
-                nodeSub = node.Nodes.Add(strFoleName)
+                nodeSub = node.Nodes.Add(dir.Name)
                 ' The tag keeps the real disk path for the node's display path.
                 nodeSub.Tag = RealPathGet(nodeSub.FullPath)
                 TreeViewBuild(dir.FullName, nodeSub)
