@@ -50,9 +50,7 @@ Partial Public Class frmMain
                 menu2Delete_Click(sender, e)
             Case 15 '属性
                 'フォーカスがどのコントロールに当たってるかで判断
-                Dim ActCtrl As Control
-                ActCtrl = Me.ActiveControl
-                If ActCtrl.Name = "TreeView1" Then
+                If Me.ActiveControl.Name = "TreeView1" Then
                     '属性(アカウント)
                     menu4Propaty_Click(sender, e)
                 Else
@@ -62,8 +60,7 @@ Partial Public Class frmMain
 
             Case 16 '設定
                 'フォント読み込み
-                Dim targetpath As String = System.IO.Path.Combine(HtmlPath, "html.css")
-                Dim pfile As New System.IO.StreamReader(targetpath, System.Text.Encoding.GetEncoding(932))
+                Dim pfile As New System.IO.StreamReader(System.IO.Path.Combine(HtmlPath, "html.css"), System.Text.Encoding.GetEncoding(932))
                 While pfile.Peek() > -1
                     FileColName = pfile.ReadLine()
                     FileColCol = Split(FileColName, ": ")
