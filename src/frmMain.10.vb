@@ -16,10 +16,10 @@ Partial Public Class frmMain
 
         Dim FontTargetName As String
         Dim FontTargetSize As String
+        Dim FontTargetWeight As String
         Dim FontTargetStyle As String
-        Dim FontFKind1 As String
-        Dim FileColName As String
-        Dim FileColCol As Object
+        Dim CssLine As String
+        Dim CssCols As Object
 
         ' Any button click ends folder-name editing first.
         TreeView1.LabelEdit = False
@@ -62,24 +62,24 @@ Partial Public Class frmMain
                 'フォント読み込み
                 Dim pfile As New System.IO.StreamReader(System.IO.Path.Combine(HtmlPath, "html.css"), System.Text.Encoding.GetEncoding(932))
                 While pfile.Peek() > -1
-                    FileColName = pfile.ReadLine()
-                    FileColCol = Split(FileColName, ": ")
+                    CssLine = pfile.ReadLine()
+                    CssCols = Split(CssLine, ": ")
                     ' Each line is split at ": ", and the part before it must equal the key
                     ' exactly, trailing space included. Example: "font-size: 10pt;" gives "10".
-                    If FileColCol(0) = "font-size" Then
-                        FontTargetSize = Replace(FileColCol(1), "pt;", "")
+                    If CssCols(0) = "font-size" Then
+                        FontTargetSize = Replace(CssCols(1), "pt;", "")
                     End If
-                    If FileColCol(0) = "font-family" Then
-                        FontTargetName = Replace(FileColCol(1), "'", "")
+                    If CssCols(0) = "font-family" Then
+                        FontTargetName = Replace(CssCols(1), "'", "")
                         FontTargetName = Replace(FontTargetName, ";", "")
                     End If
-                    If FileColCol(0) = "font-weight" Then
-                        FontTargetStyle = FileColCol(1)
-                        FontTargetStyle = Replace(FontTargetStyle, ";", "")
+                    If CssCols(0) = "font-weight" Then
+                        FontTargetWeight = CssCols(1)
+                        FontTargetWeight = Replace(FontTargetWeight, ";", "")
                     End If
-                    If FileColCol(0) = "font-style " Then
-                        FontFKind1 = FileColCol(1)
-                        FontFKind1 = Replace(FontFKind1, ";", "")
+                    If CssCols(0) = "font-style " Then
+                        FontTargetStyle = CssCols(1)
+                        FontTargetStyle = Replace(FontTargetStyle, ";", "")
                     End If
                 End While
                 pfile.Close()
@@ -89,15 +89,15 @@ Partial Public Class frmMain
                 BodyFontSize = FontTargetSize
                 ' Any weight other than "normal" is treated as bold, and any style other than
                 ' "normal" as italic.
-                If FontTargetStyle = "normal" Then
-                    If FontFKind1 = "normal" Then
+                If FontTargetWeight = "normal" Then
+                    If FontTargetStyle = "normal" Then
                         BodyFontStyle = FontStyle.Regular
                     Else
                         BodyFontStyle = FontStyle.Italic
                     End If
 
                 Else
-                    If FontFKind1 = "normal" Then
+                    If FontTargetStyle = "normal" Then
                         BodyFontStyle = FontStyle.Bold
                     Else
                         ' Bold (1) + Italic (2) = 3, the same as combining the two flags.
