@@ -238,7 +238,7 @@ Partial Public Class frmMain
 
         Dim Motopath As String
         Dim Sakipath As String
-        Dim Sakipathdms As String
+        Dim MotoDirPath As String
         Dim ZenpathRev As String
         Dim tmpStr As String
         Dim tmptNode As TreeNode
@@ -279,7 +279,7 @@ Partial Public Class frmMain
                 ' one under the parent's Tag.
                 Sakipath = TreeView1.SelectedNode.Parent.Tag
                 Sakipath = System.IO.Path.Combine(Sakipath, getLabel)
-                Sakipathdms = TreeView1.SelectedNode.Tag
+                MotoDirPath = TreeView1.SelectedNode.Tag
                 If System.IO.Directory.Exists(Sakipath) = True Then
                     MessageBox.Show("その名前は既に使われています。　　", "エラー", _
                     MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -329,7 +329,7 @@ Partial Public Class frmMain
 
         ' The directory is moved before any node is changed, so if the move throws, the tree and
         ' filter.def keep the old name.
-        System.IO.Directory.Move(Sakipathdms, Sakipath)
+        System.IO.Directory.Move(MotoDirPath, Sakipath)
         TreeView1.Refresh()
         TreeView1.SelectedNode.Text = getLabel
         TreeView1.SelectedNode.Tag = System.IO.Path.Combine(TreeView1.SelectedNode.Parent.Tag, getLabel)
