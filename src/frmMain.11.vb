@@ -168,8 +168,6 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub TreeView1_QueryContinueDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.QueryContinueDragEventArgs) Handles TreeView1.QueryContinueDrag
-        Dim TVT As TreeView
-        TVT = TreeView1
         ' Pressing both mouse buttons cancels the drag and restores the selection saved in
         ' ItemDrag.
         If MouseButtons = Windows.Forms.MouseButtons.Left + Windows.Forms.MouseButtons.Right Then
@@ -310,8 +308,7 @@ Partial Public Class frmMain
             InfoTable.Clear()
             Indicate = clsNode.FullPath
             Indicate = Strings.Mid(Indicate, InStr(Indicate, "\") + 1, Len(Indicate))
-            Dim LeftStr As String = Strings.Left(Indicate, 3)
-            Select Case LeftStr
+            Select Case Strings.Left(Indicate, 3)
                 Case "受信箱", "送信箱"
                     Indicate = "!!!" & Indicate
                 Case "ごみ箱"
@@ -431,11 +428,9 @@ Partial Public Class frmMain
         Next
         ListView1.BeginUpdate()
         ListView1.Items.Clear()
-        Dim idxfile As String
-        idxfile = IO.Path.Combine(Target, "Folder.idx")
         Dim MS As StreamWriter
         ' The emptied folder's Folder.idx is truncated to zero length.
-        MS = New StreamWriter(idxfile, False, Encoding.GetEncoding(932))
+        MS = New StreamWriter(IO.Path.Combine(Target, "Folder.idx"), False, Encoding.GetEncoding(932))
         MS.Close()
         ' The trash index is rebuilt because the trash has just received files.
         Call IndexRebuild(DeletePath)
@@ -458,8 +453,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
         '現在のフォルダ
-        Dim MoveFolder As String = CStr(TreeView1.SelectedNode.Tag)
-        Call IndexRebuild(MoveFolder)
+        Call IndexRebuild(CStr(TreeView1.SelectedNode.Tag))
         listViewItemSorter.Order = SortOrder.None
         sub_ListView()
         ' カラム表示の更新
@@ -473,9 +467,8 @@ Partial Public Class frmMain
                 ListView1.Columns(Num).Text = Replace(ListView1.Columns(Num).Text, "　▼", "")
             End If
         Next
-        Dim INIFULLPathN As String = IO.Path.Combine(MailPath, "mail.ini")
         ' The whole of mail.ini is replaced by these two lines.
-        Dim MS As New StreamWriter(INIFULLPathN, False, Encoding.GetEncoding(932))
+        Dim MS As New StreamWriter(IO.Path.Combine(MailPath, "mail.ini"), False, Encoding.GetEncoding(932))
         MS.WriteLine(0)
         MS.WriteLine(4)
         MS.Close()
@@ -534,8 +527,7 @@ Partial Public Class frmMain
             FolderNameBuff = CStr(FilterTable.Item(i))
             ' A key that already has its prefix, such as "!!ごみ箱…", starts with "!!ご" and so is not
             ' prefixed twice.
-            Dim LeftStr As String = Strings.Left(FolderNameBuff, 3)
-            Select Case LeftStr
+            Select Case Strings.Left(FolderNameBuff, 3)
                 Case "受信箱", "送信箱"
                     FolderNameBuff = "!!!" & FolderNameBuff
                 Case "ごみ箱"
@@ -572,11 +564,9 @@ Partial Public Class frmMain
             ListView2.Visible = False
             Call HtmlClear()
         End If
-        Dim idxfile As String
         ' The trash's Folder.idx is truncated after its mail is gone.
-        idxfile = IO.Path.Combine(Target, "Folder.idx")
         Dim MS2m As StreamWriter
-        MS2m = New StreamWriter(idxfile, False, Encoding.GetEncoding(932))
+        MS2m = New StreamWriter(IO.Path.Combine(Target, "Folder.idx"), False, Encoding.GetEncoding(932))
         MS2m.Close()
         StatusBarPanel2.Text = (ListView1.Items.Count) & " 件" & "　　"
     End Sub
