@@ -500,12 +500,12 @@ Partial Public Class frmMain
             End If
         Next
         Dim FolderNode As TreeNode
-        Dim files As String
+        Dim SubDir As String
         Dim DirList() As String
         '' ディレクトリ内の全サブディレクトリを削除
         DirList = System.IO.Directory.GetDirectories(Target)
-        For Each files In DirList
-            Directory.Delete(files, True)
+        For Each SubDir In DirList
+            Directory.Delete(SubDir, True)
         Next
         FolderNode = New TreeNode
 
@@ -519,7 +519,7 @@ Partial Public Class frmMain
         DefTblGene(MoveSave, FilterTable)
 
         Dim halfbuff As String
-        Dim INIFULLPath As String
+        Dim DefFullPath As String
         Dim MS As StreamReader
         Dim OutString As String
 
@@ -534,8 +534,8 @@ Partial Public Class frmMain
                     FolderNameBuff = "!!" & FolderNameBuff
             End Select
             OutString = ""
-            INIFULLPath = IO.Path.Combine(MailPath, "filter.def")
-            MS = New StreamReader(INIFULLPath, Encoding.GetEncoding(932))
+            DefFullPath = IO.Path.Combine(MailPath, "filter.def")
+            MS = New StreamReader(DefFullPath, Encoding.GetEncoding(932))
             ' Unlike deleting a single folder, this drops a line if the key appears anywhere in
             ' it. filter.def is re-read and rewritten once per key.
             Do While MS.Peek() > -1
@@ -547,7 +547,7 @@ Partial Public Class frmMain
             MS.Close()
 
             Dim MS2 As StreamWriter
-            MS2 = New StreamWriter(INIFULLPath, False, Encoding.GetEncoding(932))
+            MS2 = New StreamWriter(DefFullPath, False, Encoding.GetEncoding(932))
             MS2.Write(OutString)
             MS2.Close()
         Next
