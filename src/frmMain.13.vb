@@ -304,9 +304,7 @@ Partial Public Class frmMain
         SaveList.Clear()
 
         For Each eachItem In Me.ListView1.SelectedItems
-            Dim outFile As String
-            outFile = System.IO.Path.Combine(TreeView1.SelectedNode.Tag, eachItem.SubItems(6).Text) & ".eml"
-            SaveList.Add(outFile)
+            SaveList.Add(System.IO.Path.Combine(TreeView1.SelectedNode.Tag, eachItem.SubItems(6).Text) & ".eml")
         Next
 
         Select Case Me.SaveFileDialog1.FilterIndex
@@ -542,7 +540,6 @@ Partial Public Class frmMain
         Dim SaveList As New ArrayList
         Dim Listitem As ListViewItem
         Dim i As Integer
-        Dim FileName As String
         Dim FilePath As String
 
         '添付ファイル
@@ -551,8 +548,7 @@ Partial Public Class frmMain
         ' Attachments are taken from the temp folder under AttachFolderPath, by item text, and
         ' offered for copy only.
         For Each Listitem In ListView2.SelectedItems
-            FileName = System.IO.Path.Combine(FilePath, Listitem.Text)
-            SaveList.Add(FileName)
+            SaveList.Add(System.IO.Path.Combine(FilePath, Listitem.Text))
         Next
 
         ' With nothing selected, the upper bound is -1 and the array is empty.
