@@ -337,7 +337,7 @@ Partial Public Class frmMain
 
         tagertPath = TreeView1.SelectedNode.FullPath
         moveTo = "vmgViewer\ごみ箱"
-        mode = 2
+        mode = DragDropEffects.Move
 
         ' "all" is passed only when every item in the list is selected.
         If ListView1.SelectedItems.Count = ListView1.Items.Count Then
