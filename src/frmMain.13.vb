@@ -12,7 +12,7 @@ Partial Public Class frmMain
         Dim Drop_File() As String
         Dim i As Integer
         Dim folder As String
-        Dim msg As String
+        Dim dupName As String
 
         'ドロップ先がファイルシステム外ならばドロップをキャンセル
         On Error Resume Next
@@ -31,12 +31,12 @@ Partial Public Class frmMain
 
         Cursor.Current = Cursors.WaitCursor
 
-        msg = "!重複メール"
+        dupName = "!重複メール"
 
         ' The duplicate folder is created before any file is read so that conflicting mails
         ' have somewhere to go. It is removed at the end if it stays empty; one that was already
         ' there stays.
-        folder = System.IO.Path.Combine(TreeView1.SelectedNode.Tag, msg)
+        folder = System.IO.Path.Combine(TreeView1.SelectedNode.Tag, dupName)
 
         Dim newChildNode As TreeNode
         If System.IO.Directory.Exists(folder) = False Then
@@ -60,7 +60,7 @@ Partial Public Class frmMain
             outFile.Close()
 
             With TreeView1
-                newChildNode = .SelectedNode.Nodes.Add(msg)
+                newChildNode = .SelectedNode.Nodes.Add(dupName)
                 newChildNode.Tag = folder
                 newChildNode.Expand()
                 newChildNode.ImageIndex = 14
