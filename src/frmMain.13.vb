@@ -12,7 +12,7 @@ Partial Public Class frmMain
         Dim Drop_File() As String
         Dim i As Integer
         Dim folder As String
-        Dim msg As String
+        Dim dupName As String
 
         'ドロップ先がファイルシステム外ならばドロップをキャンセル
         On Error Resume Next
@@ -31,12 +31,12 @@ Partial Public Class frmMain
 
         Cursor.Current = Cursors.WaitCursor
 
-        msg = "!重複メール"
+        dupName = "!重複メール"
 
         ' The duplicate folder is created before any file is read so that conflicting mails
         ' have somewhere to go. It is removed at the end if it stays empty; one that was already
         ' there stays.
-        folder = System.IO.Path.Combine(TreeView1.SelectedNode.Tag, msg)
+        folder = System.IO.Path.Combine(TreeView1.SelectedNode.Tag, dupName)
 
         Dim newChildNode As TreeNode
         If System.IO.Directory.Exists(folder) = False Then
@@ -60,7 +60,7 @@ Partial Public Class frmMain
             outFile.Close()
 
             With TreeView1
-                newChildNode = .SelectedNode.Nodes.Add(msg)
+                newChildNode = .SelectedNode.Nodes.Add(dupName)
                 newChildNode.Tag = folder
                 newChildNode.Expand()
                 newChildNode.ImageIndex = 14
@@ -304,9 +304,7 @@ Partial Public Class frmMain
         SaveList.Clear()
 
         For Each eachItem In Me.ListView1.SelectedItems
-            Dim outFile As String
-            outFile = System.IO.Path.Combine(TreeView1.SelectedNode.Tag, eachItem.SubItems(6).Text) & ".eml"
-            SaveList.Add(outFile)
+            SaveList.Add(System.IO.Path.Combine(TreeView1.SelectedNode.Tag, eachItem.SubItems(6).Text) & ".eml")
         Next
 
         Select Case Me.SaveFileDialog1.FilterIndex
@@ -339,7 +337,7 @@ Partial Public Class frmMain
 
         tagertPath = TreeView1.SelectedNode.FullPath
         moveTo = "vmgViewer\ごみ箱"
-        mode = 2
+        mode = DragDropEffects.Move
 
         ' "all" is passed only when every item in the list is selected.
         If ListView1.SelectedItems.Count = ListView1.Items.Count Then
@@ -542,7 +540,6 @@ Partial Public Class frmMain
         Dim SaveList As New ArrayList
         Dim Listitem As ListViewItem
         Dim i As Integer
-        Dim FileName As String
         Dim FilePath As String
 
         '添付ファイル
@@ -551,8 +548,7 @@ Partial Public Class frmMain
         ' Attachments are taken from the temp folder under AttachFolderPath, by item text, and
         ' offered for copy only.
         For Each Listitem In ListView2.SelectedItems
-            FileName = System.IO.Path.Combine(FilePath, Listitem.Text)
-            SaveList.Add(FileName)
+            SaveList.Add(System.IO.Path.Combine(FilePath, Listitem.Text))
         Next
 
         ' With nothing selected, the upper bound is -1 and the array is empty.
