@@ -85,7 +85,7 @@ Partial Public Class frmMain
 			If buf2 = "" Then
 				'アドレス帳に無い場合
 
-				fromAddr = CType(Replace(CType(msgObjs(2), String), "From: ", "", 1, 6), String)
+				fromAddr = Replace(CType(msgObjs(2), String), "From: ", "", 1, 6)
 			Else
 				' A known address is shown as "name <address>".
 				buf1 = buf2 & " " & "<" & buf1 & ">"
@@ -121,7 +121,7 @@ Partial Public Class frmMain
 
 			If buf2 = "" Then
 				'アドレス帳に無い場合
-				toAddr = CType(Replace(CType(msgObjs(7), String), "To: ", "", 1, 4), String)
+				toAddr = Replace(CType(msgObjs(7), String), "To: ", "", 1, 4)
 
 				'Tをカットしてしまう仕様
 				If toAddr = "to:" Then
@@ -320,7 +320,7 @@ Namus:
 				'１：連番モード
 				ret = Format(saveSeqNo + 1, "_0000")
 				'連番の対象ファイルは最後の文字が数字
-				InFile = CStr(strOutput & ret & ".vmg")
+				InFile = strOutput & ret & ".vmg"
 
 				' add_mode stays False in numbered mode, so each numbered file is overwritten.
 				tmpReader = New StreamWriter(InFile, add_mode, System.Text.Encoding.GetEncoding(932))
