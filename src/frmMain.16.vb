@@ -45,7 +45,7 @@ Partial Public Class frmMain
 		Dim buf2 As String
 		Dim fromAddr As String
 		Dim toAddr As String
-		Dim msgType As Integer
+		Dim mailSize As Integer
 		Dim imgNo As Integer
 		Dim mArr(m_Info.Count - 1) As ListViewItem
 		For i = 0 To m_Info.Count - 1
@@ -132,8 +132,8 @@ Partial Public Class frmMain
 				toAddr = buf1
 			End If
 
-			'メールタイプ取得
-			msgType = CInt(msgObjs(4))
+			'メールサイズ取得
+			mailSize = CInt(msgObjs(4))
 
 			'新ListView用書式
 			objs(0) = ""              '見出し
@@ -143,14 +143,14 @@ Partial Public Class frmMain
 			objs(4) = CType(msgObjs(3), String)       '題名
 			' Field 4 is shown with group separators, e.g. 12345 becomes "12,345"; objs(11) keeps
 			' the plain number.
-			objs(5) = Format(msgType, "##,##0")   'サイズ
+			objs(5) = Format(mailSize, "##,##0")   'サイズ
 			objs(6) = CType(msgObjs(5), String)       '本文
 			objs(7) = CType(msgObjs(6), String)       'File
 			'カラムの追加
 			objs(8) = CType(msgObjs(8), String)       'Y
 			objs(9) = CType(msgObjs(9), String)       'Read
 			objs(10) = CType(msgObjs(10), String)       'Type
-			objs(11) = CStr(msgType)
+			objs(11) = CStr(mailSize)
 
 			' colorSetting must run before the item is built, because the item takes WkForeColor
 			' and WkBackColor.
@@ -233,17 +233,17 @@ Namus:
 
 		Dim i As Integer
 		Dim InAddress1 As String
-		Dim tmpl As Long
+		Dim lineCount As Long
 		Dim InFile As String
 		Dim mailType As String
-		Dim y As Integer
+		Dim folderNo As Integer
 		Dim add_mode As Boolean = False
 		Dim ret As String
 		Dim ret2 As Integer
 		Dim infoArray As ArrayList
 		Dim infoFile As String
 		Dim reader1 As StreamReader
-		Dim tmpReader As StreamWriter = Nothing
+		Dim writer As StreamWriter = Nothing
 
 		retCode = ""
 
@@ -299,9 +299,9 @@ Namus:
 		' The second line of Folder.ini is the folder number written to X-JPG-FOLDERNO. With fewer
 		' than two lines it is 0.
 		If infoArray.Count > 1 Then
-			y = CInt(infoArray(1))
+			folderNo = CInt(infoArray(1))
 		Else
-			y = 0
+			folderNo = 0
 		End If
 
 		If optVmgType = "1" Then
@@ -309,7 +309,7 @@ Namus:
 			strOutput = strOutput.Remove(strOutput.LastIndexOf(".vmg"), 4)
 		Else
 			'２：上書きモード（追加モード時は追加書き）
-			tmpReader = New StreamWriter(strOutput, add_mode, System.Text.Encoding.GetEncoding(932))
+			writer = New StreamWriter(strOutput, add_mode, System.Text.Encoding.GetEncoding(932))
 		End If
 
 		InAddress1 = ""
@@ -323,7 +323,7 @@ Namus:
 				InFile = strOutput & ret & ".vmg"
 
 				' add_mode stays False in numbered mode, so each numbered file is overwritten.
-				tmpReader = New StreamWriter(InFile, add_mode, System.Text.Encoding.GetEncoding(932))
+				writer = New StreamWriter(InFile, add_mode, System.Text.Encoding.GetEncoding(932))
 			End If
 
 			InFile = CType(SaveList(i), String)
@@ -345,14 +345,14 @@ Namus:
 			End If
 
 			'SMS強制設定
-			Dim sBool As Boolean
+			Dim forcedSms As Boolean
 			If InStr(fileData, "X-IRMC-TYPE:SMS") > 0 Then
-				sBool = True
+				forcedSms = True
 			Else
-				sBool = False
+				forcedSms = False
 			End If
 
-			Dim getColor As String
+			Dim modelVariant As String
 			Select Case optModel
 				Case "SH"
 					If InStr(fileData, _
@@ -360,40 +360,40 @@ Namus:
 
 						If InStr(fileData, _
 						"X-JPG-MSGTYPE:DIGEST") > 0 Then
-							getColor = "801super"
+							modelVariant = "801super"
 						Else
-							getColor = "801sky"
+							modelVariant = "801sky"
 						End If
 					Else
-						getColor = "602"
+						modelVariant = "602"
 					End If
 
 				Case Else
-					getColor = ""
+					modelVariant = ""
 			End Select
 
 			If mailType = "SMS" Then
 
 				Select Case optModel
 					Case "SH"
-						tmpl = 0
+						lineCount = 0
 						InAddress1 = "BEGIN:VMSG" & vbCrLf
-						tmpReader.Write(InAddress1)
+						writer.Write(InAddress1)
 
 						reader = New StreamReader(InFile, System.Text.Encoding.GetEncoding(932))
 
 						While reader.Peek() > -1
 							LineFromFile = reader.ReadLine()
-							tmpl = tmpl + 1
+							lineCount = lineCount + 1
 
 							' The 801sky variant drops its first four lines and the others drop
 							' their first two. The output's own BEGIN:VMSG takes their place.
-							If getColor <> "801sky" Then
-								If tmpl < 3 Then
+							If modelVariant <> "801sky" Then
+								If lineCount < 3 Then
 									Continue While
 								End If
 							Else
-								If tmpl >= 5 Then
+								If lineCount >= 5 Then
 								Else
 									Continue While
 								End If
@@ -404,7 +404,7 @@ Namus:
 							' name.
 							ary = Split(LineFromFile, ":")
 							If ary(0) = "X-JPG-FOLDERNO" Then
-								LineFromFile = ary(0) & ":" & y
+								LineFromFile = ary(0) & ":" & folderNo
 							End If
 
 							If ary(0) = "X-IRMC-BOX" Then
@@ -415,16 +415,16 @@ Namus:
 								End If
 							End If
 
-							tmpReader.WriteLine(LineFromFile)
+							writer.WriteLine(LineFromFile)
 
 							'From801日付前半SMSが不具合（801super未対応）
 
-							If getColor = "801sky" Then
+							If modelVariant = "801sky" Then
 								If LineFromFile = "BEGIN:VBODY" Then
 									' The two property lines are joined by a bare CR, and
 									' WriteLine then adds the line break.
 									LineFromFile = "CHARSET=Shift_JIS" & vbCr & "ENCODING=quoted-printable"
-									tmpReader.WriteLine(LineFromFile)
+									writer.WriteLine(LineFromFile)
 								End If
 							End If
 						End While
@@ -434,23 +434,23 @@ Namus:
 					Case "SA", "TO", "SH3G"
 						'721SAまたは821SHの場合
 
-						tmpl = 0
+						lineCount = 0
 						InAddress1 = "BEGIN:VMSG" & vbCrLf
-						tmpReader.Write(InAddress1)
+						writer.Write(InAddress1)
 
 						reader = New StreamReader(InFile, System.Text.Encoding.GetEncoding(932))
 
 						While reader.Peek() > -1
 							LineFromFile = reader.ReadLine()
-							tmpl = tmpl + 1
+							lineCount = lineCount + 1
 
 							' Files typed X-IRMC-TYPE:SMS drop six leading lines; others drop two.
-							If sBool = True Then
-								If tmpl < 7 Then
+							If forcedSms = True Then
+								If lineCount < 7 Then
 									Continue While
 								End If
 							Else
-								If tmpl < 3 Then
+								If lineCount < 3 Then
 									Continue While
 								End If
 							End If
@@ -466,11 +466,11 @@ Namus:
 								End If
 							End If
 
-							tmpReader.WriteLine(LineFromFile)
+							writer.WriteLine(LineFromFile)
 
 							If LineFromFile = "BEGIN:VBODY" Then
-								tmpReader.WriteLine("CHARSET=Shift_JIS")
-								tmpReader.WriteLine("ENCODING=QUOTED-PRINTABLE")
+								writer.WriteLine("CHARSET=Shift_JIS")
+								writer.WriteLine("ENCODING=QUOTED-PRINTABLE")
 							End If
 						End While
 
@@ -479,35 +479,35 @@ Namus:
 				End Select
 
 			Else
-				tmpReader.WriteLine("BEGIN:VMSG")
-				tmpReader.WriteLine("VERSION:1.1")
-				tmpReader.WriteLine("X-IRMC-STATUS:READ")
-				tmpReader.WriteLine("X-IRMC-TYPE:INET")
+				writer.WriteLine("BEGIN:VMSG")
+				writer.WriteLine("VERSION:1.1")
+				writer.WriteLine("X-IRMC-STATUS:READ")
+				writer.WriteLine("X-IRMC-TYPE:INET")
 				If strType = "send" Then
-					tmpReader.WriteLine("X-IRMC-BOX:SENTBOX")
+					writer.WriteLine("X-IRMC-BOX:SENTBOX")
 				Else
-					tmpReader.WriteLine("X-IRMC-BOX:INBOX")
+					writer.WriteLine("X-IRMC-BOX:INBOX")
 				End If
-				tmpReader.WriteLine("X-JPG-MSGTYPE:EMAIL")
-				tmpReader.WriteLine("X-JPG-FOLDERNO:" & y)
-				tmpReader.WriteLine("BEGIN:VENV")
-				tmpReader.WriteLine("BEGIN:VENV")
-				tmpReader.WriteLine("BEGIN:VBODY")
+				writer.WriteLine("X-JPG-MSGTYPE:EMAIL")
+				writer.WriteLine("X-JPG-FOLDERNO:" & folderNo)
+				writer.WriteLine("BEGIN:VENV")
+				writer.WriteLine("BEGIN:VENV")
+				writer.WriteLine("BEGIN:VBODY")
 
 				'Delimited読込
 				reader = New StreamReader(InFile, System.Text.Encoding.GetEncoding(932))
 				While reader.Peek() > -1
-					tmpReader.WriteLine(reader.ReadLine())
+					writer.WriteLine(reader.ReadLine())
 				End While
 				reader.Close()
 			End If
 
 			' These closing lines are written for every message. They match the generated header's
 			' nesting: VBODY inside two VENV inside VMSG.
-			tmpReader.WriteLine("END:VBODY")
-			tmpReader.WriteLine("END:VENV")
-			tmpReader.WriteLine("END:VENV")
-			tmpReader.WriteLine("END:VMSG")
+			writer.WriteLine("END:VBODY")
+			writer.WriteLine("END:VENV")
+			writer.WriteLine("END:VENV")
+			writer.WriteLine("END:VMSG")
 
 
 			'連番処理
@@ -515,14 +515,14 @@ Namus:
 			If optVmgType = "1" Then
 				' Numbered mode closes each file after its message; single-file mode closes once
 				' after the loop.
-				tmpReader.Close()
+				writer.Close()
 				saveSeqNo = saveSeqNo + 1
 			End If
 
 		Next
 
 		If optVmgType <> "1" Then
-			tmpReader.Close()
+			writer.Close()
 		End If
 
 	End Sub
