@@ -204,8 +204,7 @@ Namus:
 		"修復のためにインデックスを再構築します。　　", "インフォメーション", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
 		'インデックスを再構築するための一覧情報取得
-		Dim tmpLog As String = Path.Combine(execPath, "vmgViewer.log")
-		Dim objW As New StreamWriter(tmpLog, False, System.Text.Encoding.GetEncoding(932))
+		Dim objW As New StreamWriter(Path.Combine(execPath, "vmgViewer.log"), False, System.Text.Encoding.GetEncoding(932))
 		objW.Write(CType(m_Info(i), String))
 		objW.Close()
 
@@ -232,13 +231,11 @@ Namus:
 		'Vmg保存フォルダ一覧時におけるVmgファイルの作成又は追加
 
 		Dim i As Integer
-		Dim InAddress1 As String
 		Dim lineCount As Long
 		Dim InFile As String
 		Dim mailType As String
 		Dim folderNo As Integer
 		Dim add_mode As Boolean = False
-		Dim ret As String
 		Dim ret2 As Integer
 		Dim infoArray As ArrayList
 		Dim infoFile As String
@@ -312,15 +309,12 @@ Namus:
 			writer = New StreamWriter(strOutput, add_mode, System.Text.Encoding.GetEncoding(932))
 		End If
 
-		InAddress1 = ""
-
 		For i = 0 To SaveList.Count - 1
 
 			If optVmgType = "1" Then
 				'１：連番モード
-				ret = Format(saveSeqNo + 1, "_0000")
 				'連番の対象ファイルは最後の文字が数字
-				InFile = strOutput & ret & ".vmg"
+				InFile = strOutput & Format(saveSeqNo + 1, "_0000") & ".vmg"
 
 				' add_mode stays False in numbered mode, so each numbered file is overwritten.
 				writer = New StreamWriter(InFile, add_mode, System.Text.Encoding.GetEncoding(932))
@@ -377,8 +371,7 @@ Namus:
 				Select Case optModel
 					Case "SH"
 						lineCount = 0
-						InAddress1 = "BEGIN:VMSG" & vbCrLf
-						writer.Write(InAddress1)
+						writer.Write("BEGIN:VMSG" & vbCrLf)
 
 						reader = New StreamReader(InFile, System.Text.Encoding.GetEncoding(932))
 
@@ -435,8 +428,7 @@ Namus:
 						'721SAまたは821SHの場合
 
 						lineCount = 0
-						InAddress1 = "BEGIN:VMSG" & vbCrLf
-						writer.Write(InAddress1)
+						writer.Write("BEGIN:VMSG" & vbCrLf)
 
 						reader = New StreamReader(InFile, System.Text.Encoding.GetEncoding(932))
 
@@ -528,7 +520,7 @@ Namus:
 	End Sub
 
 	Private Sub SaveFileListEml(ByVal strOutput)
-		Dim i As Integer, inFile As String, outFile As String, ret As String
+		Dim i As Integer, inFile As String, outFile As String
 
 		For i = 0 To SaveList.Count - 1
 			inFile = CType(SaveList(i), String)
@@ -536,8 +528,7 @@ Namus:
 			' strOutput has no extension. Several messages get numbered names, e.g. out_0001.eml,
 			' while a single message gets out.eml. Existing files are overwritten without asking.
 			If SaveList.Count > 1 Then
-				ret = Format(i + 1, "_0000")
-				outFile = strOutput & ret & ".eml"
+				outFile = strOutput & Format(i + 1, "_0000") & ".eml"
 			Else
 				outFile = strOutput & ".eml"
 			End If
@@ -583,8 +574,6 @@ Namus:
 
 		'全フォルダ共通の読込スクロール処理用ループ
 		Dim i As Integer
-		Dim tmp As String
-		Dim outStr As String
 
 		If ListView1.Items.Count = 0 Then
 			pathTbl.Clear()
@@ -604,8 +593,7 @@ Namus:
 						Exit Sub
 					End If
 
-					outStr = CStr(pathTbl(i + 1))
-					nodeSearch(Me.TreeView1.Nodes(0), outStr)
+					nodeSearch(Me.TreeView1.Nodes(0), CStr(pathTbl(i + 1)))
 
 					Me.TreeView1.SelectedNode = mySelectedNode
 
@@ -658,8 +646,7 @@ Namus:
 						Exit Sub
 					End If
 
-					tmp = CStr(pathTbl(i + 1))
-					nodeSearch(Me.TreeView1.Nodes(0), tmp)
+					nodeSearch(Me.TreeView1.Nodes(0), CStr(pathTbl(i + 1)))
 
 					Me.TreeView1.SelectedNode = mySelectedNode
 
