@@ -11,23 +11,22 @@ Partial Public Class frmMain
         If frm2.RadioButton2.Checked = True Then
             Exit Sub
         End If
-        Const spQuo As String = Chr(34)
         Dim i, j As Integer
         Dim tempword As String
         Dim oCap As MatchCollection
-        Dim openWord2, modWord, modWord2, narrowWord As String
-        Dim openWord As String = "<.*?>"
-        oCap = Regex.Matches(HtmlText, openWord, RegexOptions.Compiled)
-        Dim bobj
-        bobj = Regex.Split(HtmlText, openWord, RegexOptions.Compiled)
+        Dim wideWord, upperWord, lowerWord, narrowWord As String
+        Dim tagPattern As String = "<.*?>"
+        oCap = Regex.Matches(HtmlText, tagPattern, RegexOptions.Compiled)
+        Dim textParts
+        textParts = Regex.Split(HtmlText, tagPattern, RegexOptions.Compiled)
 
         If HtmlText = "" Then Exit Sub
 
         ' Only the text between tags is highlighted, so markup and attribute values are never
         ' changed.
-        For i = 0 To UBound(bobj)
+        For i = 0 To UBound(textParts)
             ' Pieces that are empty or a lone line break are left as they are.
-            If Not (bobj(i) = "" Or bobj(i) = vbNewLine Or bobj(i) = vbCr Or bobj(i) = vbLf) Then
+            If Not (textParts(i) = "" Or textParts(i) = vbNewLine Or textParts(i) = vbCr Or textParts(i) = vbLf) Then
                 For j = 0 To strSearch.Count - 1
                     'Geneの全角・半角の場合分け処理
                     tempword = CType(strSearch.Item(j), String)
@@ -53,22 +52,22 @@ Partial Public Class frmMain
                     ' full-width upper and lower forms, so either width matches. With CheckBox1
                     ' unchecked, the case variants and the 'i' flag are added.
                     If frm2.CheckBox2.Checked = False Then
-                        modWord = StrConv(tempword, vbWide)
-                        modWord2 = StrConv(modWord, vbUpperCase)
-                        openWord2 = StrConv(modWord, vbLowerCase)
+                        wideWord = StrConv(tempword, vbWide)
+                        upperWord = StrConv(wideWord, vbUpperCase)
+                        lowerWord = StrConv(wideWord, vbLowerCase)
                         narrowWord = StrConv(tempword, vbNarrow)
                         If frm2.CheckBox1.Checked = False Then
-                            bobj(i) = mGlobal.bobj.Replace("s/(" & modWord & "|" & modWord2 & "|" & openWord2 & "|" & narrowWord & "|" & tempword & ")/<span style='background-color: #FFFF00'>$1<\/span>/kgi", bobj(i))
+                            textParts(i) = mGlobal.bobj.Replace("s/(" & wideWord & "|" & upperWord & "|" & lowerWord & "|" & narrowWord & "|" & tempword & ")/<span style='background-color: #FFFF00'>$1<\/span>/kgi", textParts(i))
                         Else
-                            bobj(i) = mGlobal.bobj.Replace("s/(" & modWord & "|" & narrowWord & "|" & tempword & ")/<span style='background-color: #FFFF00'>$1<\/span>/kg", bobj(i))
+                            textParts(i) = mGlobal.bobj.Replace("s/(" & wideWord & "|" & narrowWord & "|" & tempword & ")/<span style='background-color: #FFFF00'>$1<\/span>/kg", textParts(i))
                         End If
                     Else
-                        openWord2 = StrConv(tempword, vbUpperCase)
-                        modWord = StrConv(tempword, vbLowerCase)
+                        upperWord = StrConv(tempword, vbUpperCase)
+                        lowerWord = StrConv(tempword, vbLowerCase)
                         If frm2.CheckBox1.Checked = False Then
-                            bobj(i) = mGlobal.bobj.Replace("s/(" & tempword & "|" & openWord2 & "|" & modWord & ")/<span style='background-color: #FFFF00'>$1<\/span>/kgi", bobj(i))
+                            textParts(i) = mGlobal.bobj.Replace("s/(" & tempword & "|" & upperWord & "|" & lowerWord & ")/<span style='background-color: #FFFF00'>$1<\/span>/kgi", textParts(i))
                         Else
-                            bobj(i) = mGlobal.bobj.Replace("s/(" & tempword & ")/<span style='background-color: #FFFF00'>$1<\/span>/kg", bobj(i))
+                            textParts(i) = mGlobal.bobj.Replace("s/(" & tempword & ")/<span style='background-color: #FFFF00'>$1<\/span>/kg", textParts(i))
                         End If
                     End If
                 Next j
@@ -78,8 +77,8 @@ Partial Public Class frmMain
         ' Splitting on a pattern without groups gives one more piece than there are matches. Text
         ' piece i is followed by tag i, and the last piece has no tag after it. For example,
         ' "a<b>c" gives pieces "a" and "c" and the tag "<b>".
-        For i = 0 To UBound(bobj)
-            HtmlText += bobj(i)
+        For i = 0 To UBound(textParts)
+            HtmlText += textParts(i)
             If i <= oCap.Count - 1 Then
                 HtmlText += oCap(i).Value
             End If
