@@ -92,11 +92,11 @@ Partial Public Class frmMain
         'Otherlistboxからくると2
         'ExeMode が "all" の場合、全てのコマンドが実行されたとみなす
         Dim i As Integer                            '汎用
-        Dim OpenDistination As String               'ファイルオープン時の一時ファイル名
-        Dim PutDistination As String                'ファイル書き込み時の一時ファイル名
-        Dim strinip3S As New ArrayList          'Folder.idxに書き込む項目
-        Dim strinip3H As New ArrayList          'Folder.idxから削除する項目
-        Dim strinip3Rev As New ArrayList        '復元する項目
+        Dim SakiFile As String                      '移動先のファイル名
+        Dim MotoFile As String                      '移動元のファイル名
+        Dim IdxLineList As New ArrayList        'Folder.idxに書き込む項目
+        Dim RemoveIndexList As New ArrayList    'Folder.idxから削除する項目
+        Dim MoveLineList As New ArrayList       '復元する項目
         Dim FileListNameList As ArrayList       'ファイル名リスト
         Dim ExeSelectFile As String
         Dim FileDistination As String           'ファイル名
@@ -122,14 +122,14 @@ Partial Public Class frmMain
         FolderIdxPath = RealPathGet(MotoFolder)
         FolderIdxPath = Path.Combine(FolderIdxPath, "Folder.idx")
 
-        strinip3S.Clear()
-        strinip3H.Clear()
-        strinip3Rev.Clear()
+        IdxLineList.Clear()
+        RemoveIndexList.Clear()
+        MoveLineList.Clear()
         FileListNameList.Clear()
 
         ' Each row becomes one tab-separated index line. The field order differs from the column
         ' order: column 3 goes to field 7, and columns 4 to 7 go to fields 3 to 6. Commas are
-        ' stripped from column 5, so "1,234" becomes "1234". strinip3S keeps the list order, so a
+        ' stripped from column 5, so "1,234" becomes "1234". IdxLineList keeps the list order, so a
         ' selected index picks the matching line.
         For Each lstTmp In ListView1.Items
             aitems(0) = lstTmp.SubItems(0).Text
@@ -143,14 +143,14 @@ Partial Public Class frmMain
             aitems(8) = lstTmp.SubItems(8).Text
             aitems(9) = lstTmp.SubItems(9).Text
             aitems(10) = lstTmp.SubItems(10).Text
-            strinip3S.Add(Join(aitems, vbTab))
+            IdxLineList.Add(Join(aitems, vbTab))
         Next
 
-        'strinip3Sにリストボックスの内容を追加
+        'IdxLineListにリストボックスの内容を追加
         If DropMode = 2 Then                'MotoFolder.Folder.idxの更新と項目をFileListNameListに移送
             If ExeMode = "all" Then
                 For Each i In ListView1.SelectedIndices
-                    strinip3Rev.Add(strinip3S.Item(i))
+                    MoveLineList.Add(IdxLineList.Item(i))
                     FileListNameList.Add(ListView1.Items(i).SubItems(6).Text & ".eml")
                 Next
                 ' Opening with append False and closing at once leaves Folder.idx empty. Here
@@ -160,16 +160,16 @@ Partial Public Class frmMain
                 sw1.Close()
             Else
                 For Each i In ListView1.SelectedIndices
-                    strinip3Rev.Add(strinip3S.Item(i))
-                    strinip3H.Add(i)
+                    MoveLineList.Add(IdxLineList.Item(i))
+                    RemoveIndexList.Add(i)
                     FileListNameList.Add(ListView1.Items(i).SubItems(6).Text & ".eml")
                 Next
                 ' Rows are removed from the highest collected index down, so each removal leaves
                 ' the positions still to be removed unchanged. This relies on the indices having
                 ' been collected in ascending order.
-                i = strinip3H.Count - 1
+                i = RemoveIndexList.Count - 1
                 Do While i >= 0
-                    strinip3S.RemoveAt(CInt(strinip3H(i)))
+                    IdxLineList.RemoveAt(CInt(RemoveIndexList(i)))
                     i -= 1
                 Loop
 
@@ -178,14 +178,14 @@ Partial Public Class frmMain
                 Dim sw1 As System.IO.StreamWriter = New StreamWriter(FolderIdxPath, False, Encoding.GetEncoding(932))
 
                 'moto側.Folder.idxの上書き
-                For i = 0 To strinip3S.Count - 1
-                    sw1.WriteLine(strinip3S.Item(i))
+                For i = 0 To IdxLineList.Count - 1
+                    sw1.WriteLine(IdxLineList.Item(i))
                 Next
                 sw1.Close()
             End If
         Else
             For Each i In ListView1.SelectedIndices
-                strinip3Rev.Add(strinip3S.Item(i))
+                MoveLineList.Add(IdxLineList.Item(i))
                 FileListNameList.Add(ListView1.Items(i).SubItems(6).Text & ".eml")
             Next
         End If
@@ -203,10 +203,10 @@ Partial Public Class frmMain
             ' exist keeps one index line per file.
             Dim sw1 As System.IO.StreamWriter = New StreamWriter(FolderIdxPath, True, Encoding.GetEncoding(932))
 
-            For i = 0 To strinip3Rev.Count - 1
-                OpenDistination = Path.Combine(FileDistination, CType(FileListNameList(i), String))
-                If File.Exists(OpenDistination) = False Then
-                    sw1.WriteLine(strinip3Rev.Item(i))
+            For i = 0 To MoveLineList.Count - 1
+                SakiFile = Path.Combine(FileDistination, CType(FileListNameList(i), String))
+                If File.Exists(SakiFile) = False Then
+                    sw1.WriteLine(MoveLineList.Item(i))
                 End If
             Next
             sw1.Close()
@@ -229,24 +229,24 @@ Partial Public Class frmMain
                         objFsoCopy.Delete()
                     End If
                 Else
-                    PutDistination = Path.Combine(motostr, lstTmp.SubItems(6).Text & ".eml")
-                    OpenDistination = Path.Combine(sakistr, lstTmp.SubItems(6).Text & ".eml")
+                    MotoFile = Path.Combine(motostr, lstTmp.SubItems(6).Text & ".eml")
+                    SakiFile = Path.Combine(sakistr, lstTmp.SubItems(6).Text & ".eml")
 
                     If DropMode = 2 Then
-                        objFsoMove = New FileInfo(PutDistination)
+                        objFsoMove = New FileInfo(MotoFile)
                         ' A message already present in the destination is not overwritten. The
                         ' source file is deleted instead, so a move never leaves two copies.
-                        If (File.Exists(OpenDistination) = False) And (File.Exists(PutDistination) = True) Then
-                            objFsoMove.MoveTo(OpenDistination)
+                        If (File.Exists(SakiFile) = False) And (File.Exists(MotoFile) = True) Then
+                            objFsoMove.MoveTo(SakiFile)
                         Else
                             objFsoMove.Delete()
                         End If
                     Else
-                        objFsoCopy = New FileInfo(PutDistination)
+                        objFsoCopy = New FileInfo(MotoFile)
 
                         ' Copy mode never overwrites and always keeps the source file.
-                        If (File.Exists(OpenDistination) = False) And (File.Exists(PutDistination) = True) Then
-                            objFsoCopy.CopyTo(OpenDistination)
+                        If (File.Exists(SakiFile) = False) And (File.Exists(MotoFile) = True) Then
+                            objFsoCopy.CopyTo(SakiFile)
                         End If
                     End If
                 End If
@@ -262,23 +262,23 @@ Partial Public Class frmMain
                         objFsoCopy.Delete()
                     End If
                 Else
-                    PutDistination = Path.Combine(motostr, lstTmp.SubItems(6).Text & ".eml")
-                    OpenDistination = Path.Combine(sakistr, lstTmp.SubItems(6).Text & ".eml")
+                    MotoFile = Path.Combine(motostr, lstTmp.SubItems(6).Text & ".eml")
+                    SakiFile = Path.Combine(sakistr, lstTmp.SubItems(6).Text & ".eml")
 
                     If DropMode = 2 Then
                         'move
                         ListView1.Items.Remove(lstTmp)
-                        objFsoMove = New FileInfo(PutDistination)
-                        If (File.Exists(OpenDistination) = False) And (File.Exists(PutDistination) = True) Then
-                            objFsoMove.MoveTo(OpenDistination)
+                        objFsoMove = New FileInfo(MotoFile)
+                        If (File.Exists(SakiFile) = False) And (File.Exists(MotoFile) = True) Then
+                            objFsoMove.MoveTo(SakiFile)
                         Else
                             objFsoMove.Delete()
                         End If
                     Else
-                        objFsoCopy = New FileInfo(PutDistination)
+                        objFsoCopy = New FileInfo(MotoFile)
 
-                        If (File.Exists(OpenDistination) = False) And (File.Exists(PutDistination) = True) Then
-                            objFsoCopy.CopyTo(OpenDistination)
+                        If (File.Exists(SakiFile) = False) And (File.Exists(MotoFile) = True) Then
+                            objFsoCopy.CopyTo(SakiFile)
                         End If
                     End If
                 End If
