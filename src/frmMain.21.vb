@@ -332,10 +332,8 @@ Partial Public Class frmMain
         Dim childNode As TreeNode
         Dim tmpNode As TreeNode
         Dim tmpInitStr As ArrayList
-        Dim iChilds As Integer
         Dim tmpStr As String
         Dim sr As StreamReader
-        Dim srTmp As Object
 
         tmpInitStr = New ArrayList
         childNode = rootNode
@@ -359,8 +357,7 @@ Partial Public Class frmMain
                 ' The three fixed folders keep the icons they already have.
                 If (childNode.FullPath = "vmgViewer\受信箱") Or (childNode.FullPath = "vmgViewer\送信箱") Or (childNode.FullPath = "vmgViewer\ごみ箱") Then
                 ElseIf tmpInitStr.Count > 2 Then
-                    srTmp = tmpInitStr(2)
-                    If srTmp = 0 Then
+                    If tmpInitStr(2) = 0 Then
                         childNode.ImageIndex = 0
                         childNode.SelectedImageIndex = 1
                     Else
@@ -371,8 +368,7 @@ Partial Public Class frmMain
                     End If
                 End If
             End If
-            iChilds = childNode.GetNodeCount(False)
-            If iChilds > 0 Then
+            If childNode.GetNodeCount(False) > 0 Then
                 rootNode = childNode
                 ExpandRead(rootNode)
             End If
@@ -384,7 +380,6 @@ Partial Public Class frmMain
         Dim childNode As TreeNode
         Dim tmpNode As TreeNode
         Dim tmpInitStr As ArrayList
-        Dim iChilds As Integer
         Dim tmpStr As String
         Dim sw As StreamWriter
         Dim sr As StreamReader
@@ -418,8 +413,7 @@ Partial Public Class frmMain
             If tmpInitStr.Count > 1 Then sw.WriteLine(tmpInitStr(1))
             If tmpInitStr.Count > 2 Then sw.WriteLine(tmpInitStr(2))
             sw.Close()
-            iChilds = childNode.GetNodeCount(False)
-            If iChilds > 0 Then
+            If childNode.GetNodeCount(False) > 0 Then
                 rootNode = childNode
                 ExpandWrite(rootNode)
             End If

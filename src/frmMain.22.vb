@@ -8,7 +8,6 @@ Partial Public Class frmMain
     Private Sub DefTblGene(ByVal rootNode As TreeNode, ByVal defTbl As ArrayList)
         Dim node As TreeNode = rootNode
         Dim target As String
-        Dim count As Integer
 
         Dim top3 As String
 
@@ -31,8 +30,7 @@ Partial Public Class frmMain
                 defTbl.Add(target & "\")
             End If
 
-            count = node.GetNodeCount(False)
-            If count > 0 Then
+            If node.GetNodeCount(False) > 0 Then
                 ' Reassigning the parameter does not change the collection the loop already
                 ' enumerates.
                 rootNode = node
@@ -43,12 +41,10 @@ Partial Public Class frmMain
 
     Private Sub FullPathSet(ByVal rootNode As TreeNode, ByVal pathTbl As ArrayList)
         Dim node As TreeNode = rootNode
-        Dim count As Integer
 
         For Each node In rootNode.Nodes
             pathTbl.Add(node.FullPath)
-            count = node.GetNodeCount(False)
-            If count > 0 Then
+            If node.GetNodeCount(False) > 0 Then
                 rootNode = node
                 FullPathSet(rootNode, pathTbl)
             End If
@@ -58,12 +54,10 @@ Partial Public Class frmMain
     '拡張子が変わる場合は整理でフォルダタグを振り直すことになるのでそれに対応
     Private Sub TagRebuild(ByVal rootNode As TreeNode)
         Dim node As TreeNode = rootNode
-        Dim count As Integer
 
         For Each node In rootNode.Nodes
             node.Tag = RealPathGet(node.FullPath)
-            count = node.GetNodeCount(False)
-            If count > 0 Then
+            If node.GetNodeCount(False) > 0 Then
                 rootNode = node
                 TagRebuild(rootNode)
             End If
@@ -74,7 +68,6 @@ Partial Public Class frmMain
     '全索引再構築用にノードのタグとタイプを配列に収容する
     Private Sub tagSet(ByVal rootNode As TreeNode, ByRef tagTbl As ArrayList, ByRef typeTbl As ArrayList)
         Dim node As TreeNode = rootNode
-        Dim count As Integer
         Dim top13 As String
 
         For Each node In rootNode.Nodes
@@ -90,8 +83,7 @@ Partial Public Class frmMain
             End If
             ' Nodes outside these three folders add a tag but no type, so tagTbl and typeTbl line
             ' up by index only when every node sits under them.
-            count = node.GetNodeCount(False)
-            If count > 0 Then
+            If node.GetNodeCount(False) > 0 Then
                 rootNode = node
                 tagSet(rootNode, tagTbl, typeTbl)
             End If
@@ -102,9 +94,8 @@ Partial Public Class frmMain
     '再帰処理で対応する
     Private Function ExpandCheck(ByVal root As TreeNode) As Boolean
         Dim rc As Boolean = False
-        Dim node As TreeNode = root
 
-        If node.IsExpanded Then
+        If root.IsExpanded Then
             rc = True
         End If
 
@@ -115,7 +106,6 @@ Partial Public Class frmMain
     Private Sub AddressGet()
         'アドレス帳をmGlobalの配列に取り込む
         Dim path As String = System.IO.Path.Combine(MailPath, "address.txt")
-        Dim fg As String
         Dim WkTbl
 
         AddArray.Clear()
@@ -123,10 +113,9 @@ Partial Public Class frmMain
         Dim sr As System.IO.StreamReader = New System.IO.StreamReader(path, System.Text.Encoding.GetEncoding(932))
 
         While sr.Peek() > -1
-            fg = sr.ReadLine()
             ' Each line is "address,name". A line without a comma (an empty line too) gives an
             ' empty name, which the lookups treat as no entry.
-            WkTbl = Split(fg, ",")
+            WkTbl = Split(sr.ReadLine(), ",")
             AddArray.Add(WkTbl(0))
             NameArray.Add(If(UBound(WkTbl) > 0, WkTbl(1), ""))
         End While
@@ -162,13 +151,11 @@ Partial Public Class frmMain
         frm1.Refresh()
         frmRun2.Refresh()
         Dim node As TreeNode = rootNode
-        Dim count As Integer
 
 
         For Each node In rootNode.Nodes
             IndexRebuild(node.Tag)
-            count = node.GetNodeCount(False)
-            If count > 0 Then
+            If node.GetNodeCount(False) > 0 Then
                 rootNode = node
                 indexAllRebuild(rootNode)
             End If
@@ -211,7 +198,6 @@ Partial Public Class frmMain
         'html.cssのフォント情報取得
         Dim path As String = System.IO.Path.Combine(HtmlPath, "html.css")
         Dim sr As System.IO.StreamReader = New System.IO.StreamReader(path, System.Text.Encoding.GetEncoding(932))
-        Dim fgx As String
         Dim WkTbl
         Dim BodyFontName As String
         Dim BodyFontSize As String
@@ -219,10 +205,9 @@ Partial Public Class frmMain
         Dim BodyFontWeight As String
 
         While sr.Peek() > -1
-            fgx = sr.ReadLine()
             ' Only lines written exactly as "key: value" are recognised. Indented lines keep their
             ' leading spaces and match no key.
-            WkTbl = Split(fgx, ": ")
+            WkTbl = Split(sr.ReadLine(), ": ")
             If WkTbl(0) = "font-size" Then
                 BodyFontSize = Replace(WkTbl(1), "pt;", "")
             End If
