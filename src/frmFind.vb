@@ -31,50 +31,50 @@ Public Class frmFind
         'クラスフォームに本フォームを登録
         frm2 = Me
 
-        Dim str0 As String
-        Dim str1 As String
-        Dim str2 As String
-        Dim str3 As String
-        Dim str4 As String
-        Dim str5 As String
-        Dim str6 As String
-        Dim str7 As String
+        Dim searchX As String
+        Dim searchY As String
+        Dim searchCol2 As String
+        Dim searchCol3 As String
+        Dim searchHeight As String
+        Dim searchWidth As String
+        Dim searchCol0 As String
+        Dim searchCol1 As String
 
-        str0 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchX = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                       "Settings", "SearchX", "")
-        str1 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchY = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                       "Settings", "SearchY", "")
-        str4 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchHeight = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                         "Settings", "SearchHeight", "")
-        str5 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchWidth = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                         "Settings", "SearchWidth", "")
-        str6 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchCol0 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                         "Settings", "SearchCol0", "")
-        str7 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchCol1 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                         "Settings", "SearchCol1", "")
-        str2 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchCol2 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                           "Settings", "SearchCol2", "")
-        str3 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchCol3 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                           "Settings", "SearchCol3", "")
         ' SearchX/SearchY and SearchCol0 to SearchCol3 are always saved together in
         ' frmFind_Closed, so only the first key of each group is tested. Column 4 is never
         ' restored and keeps its designer width of 0.
-        If str0 <> "" Then
-            Me.Location = New Point(CInt(str0), CInt(str1))
+        If searchX <> "" Then
+            Me.Location = New Point(CInt(searchX), CInt(searchY))
         Else
             Me.Location = New Point(frm1.Location.X + 100, frm1.Location.Y + 80)
         End If
-        If str4 <> "" Then
-            Me.Height = CInt(str4)
+        If searchHeight <> "" Then
+            Me.Height = CInt(searchHeight)
         End If
-        If str5 <> "" Then
-            Me.Width = CInt(str5)
+        If searchWidth <> "" Then
+            Me.Width = CInt(searchWidth)
         End If
-        If str6 <> "" Then
-            Me.ListView1.Columns(0).Width = CInt(str6)
-            Me.ListView1.Columns(1).Width = CInt(str7)
-            Me.ListView1.Columns(2).Width = CInt(str2)
-            Me.ListView1.Columns(3).Width = CInt(str3)
+        If searchCol0 <> "" Then
+            Me.ListView1.Columns(0).Width = CInt(searchCol0)
+            Me.ListView1.Columns(1).Width = CInt(searchCol1)
+            Me.ListView1.Columns(2).Width = CInt(searchCol2)
+            Me.ListView1.Columns(3).Width = CInt(searchCol3)
         End If
 
         listViewItemSorter = New ListViewItemComparer()
