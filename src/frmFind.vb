@@ -115,12 +115,12 @@ Public Class frmFind
     End Sub
 
     Private Sub frmFind_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
-        Dim str0 As String
-        str0 = frm1.TreeView1.SelectedNode.FullPath
+        Dim folderPath As String
+        folderPath = frm1.TreeView1.SelectedNode.FullPath
         ' Drops the first path segment. "vmgViewer\Inbox\Work" has its "\" at 10 of 20 characters,
         ' so the last 10 remain: "Inbox\Work". A path with no "\" is kept whole.
-        str0 = Strings.Right(str0, Len(str0) - InStr(str0, "\"))
-        Me.Text = "検索 [" & str0 & "]"
+        folderPath = Strings.Right(folderPath, Len(folderPath) - InStr(folderPath, "\"))
+        Me.Text = "検索 [" & folderPath & "]"
         Me.Refresh()
         If Me.ListView1.Items.Count = 0 Then
             frm2.ComboBox2.Focus()
@@ -410,7 +410,7 @@ Public Class frmFind
         Dim ii As Integer
         Dim searchStr As String
         Dim scrVmgViewerPath As String
-        Dim sss As String
+        Dim targetStr As String
         Dim strArray() As String
         Dim found As Boolean
         Dim subject As String
@@ -421,8 +421,8 @@ Public Class frmFind
         Dim coreData As Object
         Dim bodyArray As Object
         Dim myFolder As String
-        Dim subj1 As String
-        Dim fromSw As String
+        Dim fromName As String
+        Dim fromDisplay As String
 
         Dim targetFiles As New ArrayList
 
@@ -506,20 +506,20 @@ Public Class frmFind
                     subject = "(No Subject)"
                 End If
                 fromStr = PicUpAddress(coreData(1))
-                subj1 = ""
+                fromName = ""
                 ' AddArray and NameArray are parallel. A known address is shown as "Name
                 ' <address>", otherwise the raw From value is shown.
                 For ii = 0 To AddArray.Count - 1
                     If AddArray(ii) = fromStr Then
-                        subj1 = CStr(NameArray(ii))
+                        fromName = CStr(NameArray(ii))
                         Exit For
                     End If
                 Next
-                If subj1 = "" Then
-                    fromSw = Replace(coreData(1), "From: ", "", 1, 6)
+                If fromName = "" Then
+                    fromDisplay = Replace(coreData(1), "From: ", "", 1, 6)
                 Else
-                    fromStr = subj1 & " <" & fromStr & ">"
-                    fromSw = fromStr
+                    fromStr = fromName & " <" & fromStr & ">"
+                    fromDisplay = fromStr
                 End If
                 ' A bare "date:" means no Date value, shown as blank.
                 If coreData(2) = "date:" Then
@@ -561,15 +561,15 @@ Public Class frmFind
                         If frm2.RadioButton1.Checked = True Or frm2.RadioButton2.Checked = True Then
                             '検索対象に件名が含まれる場合
                             If frm2.CheckBox1.Checked = False Then
-                                sss = subject.ToLower
+                                targetStr = subject.ToLower
                             Else
-                                sss = subject
+                                targetStr = subject
                             End If
                             If frm2.CheckBox2.Checked = False Then
-                                sss = StrConv(sss, vbWide, 0)
+                                targetStr = StrConv(targetStr, vbWide, 0)
                             End If
                             For ii = 0 To UBound(strArray)
-                                If InStr(sss, strArray(ii)) > 0 Then
+                                If InStr(targetStr, strArray(ii)) > 0 Then
                                     '検索文字列が1つでもあればFound
                                     found = True
                                     Exit For
@@ -579,15 +579,15 @@ Public Class frmFind
                         If frm2.RadioButton1.Checked = True Or frm2.RadioButton3.Checked = True Then
                             '検索対象に本文が含まれる場合
                             If frm2.CheckBox1.Checked = False Then
-                                sss = searchStr.ToLower
+                                targetStr = searchStr.ToLower
                             Else
-                                sss = searchStr
+                                targetStr = searchStr
                             End If
                             If frm2.CheckBox2.Checked = False Then
-                                sss = StrConv(sss, vbWide, 0)
+                                targetStr = StrConv(targetStr, vbWide, 0)
                             End If
                             For ii = 0 To UBound(strArray)
-                                If InStr(sss, strArray(ii)) > 0 Then
+                                If InStr(targetStr, strArray(ii)) > 0 Then
                                     '検索文字列が1つでもあればFound
                                     found = True
                                     Exit For
@@ -600,32 +600,32 @@ Public Class frmFind
                         If frm2.RadioButton1.Checked = True Then
                             '検索対象に件名と本文が含まれる場合
                             If frm2.CheckBox1.Checked = False Then
-                                sss = subject.ToLower & searchStr.ToLower
+                                targetStr = subject.ToLower & searchStr.ToLower
                             Else
-                                sss = subject & searchStr
+                                targetStr = subject & searchStr
                             End If
                         End If
                         If frm2.RadioButton2.Checked = True Then
                             '検索対象に件名が含まれる場合
                             If frm2.CheckBox1.Checked = False Then
-                                sss = subject.ToLower
+                                targetStr = subject.ToLower
                             Else
-                                sss = subject
+                                targetStr = subject
                             End If
                         End If
                         If frm2.RadioButton3.Checked = True Then
                             '検索対象に本文が含まれる場合
                             If frm2.CheckBox1.Checked = False Then
-                                sss = searchStr.ToLower
+                                targetStr = searchStr.ToLower
                             Else
-                                sss = searchStr
+                                targetStr = searchStr
                             End If
                         End If
                         If frm2.CheckBox2.Checked = False Then
-                            sss = StrConv(sss, vbWide, 0)
+                            targetStr = StrConv(targetStr, vbWide, 0)
                         End If
                         For ii = 0 To UBound(strArray)
-                            If InStr(sss, strArray(ii)) = 0 Then
+                            If InStr(targetStr, strArray(ii)) = 0 Then
                                 '検索文字列が1つでも無ければNot Found
                                 found = False
                                 Exit For
@@ -641,7 +641,7 @@ Public Class frmFind
                     If frm2.ComboBox1.SelectedIndex = 0 Or Val(xvmgviewerstatus) = frm2.ComboBox1.SelectedIndex _
                         Or frm2.ComboBox1.SelectedIndex = 7 And Val(xvmgviewerstatus) <> 0 Then
                         frm2.Invoke(New MethodInvoker(Sub()
-                            frm2.ListView1.Items.Add(New System.Windows.Forms.ListViewItem(New String() {subject, fromSw, dateStr, myFolder, messageId}))
+                            frm2.ListView1.Items.Add(New System.Windows.Forms.ListViewItem(New String() {subject, fromDisplay, dateStr, myFolder, messageId}))
                             frm2.Label4.Text = CStr(frm2.ListView1.Items.Count)
                             frm2.Label4.Refresh()
                         End Sub))
