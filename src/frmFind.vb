@@ -188,10 +188,8 @@ Public Class frmFind
             Exit Sub
         End If
 
-        Dim sss As String
         ' nodeSearch leaves the matching tree node in mySelectedNode.
-        sss = "vmgViewer\" & Me.ListView1.Items(lst1.Index).SubItems(3).Text
-        nodeSearch(frm1.TreeView1.Nodes(0), sss)
+        nodeSearch(frm1.TreeView1.Nodes(0), "vmgViewer\" & Me.ListView1.Items(lst1.Index).SubItems(3).Text)
         frm1.TreeView1.SelectedNode = mySelectedNode
         mySelectedNode.Expand()
         frm1.ListView1.SelectedItems.Clear()
@@ -336,9 +334,7 @@ Public Class frmFind
             Exit Sub
         End If
 
-        Dim sss As String
-        sss = "vmgViewer\" & Me.ListView1.Items(lst1.Index).SubItems(3).Text
-        nodeSearch(frm1.TreeView1.Nodes(0), sss)
+        nodeSearch(frm1.TreeView1.Nodes(0), "vmgViewer\" & Me.ListView1.Items(lst1.Index).SubItems(3).Text)
         frm1.TreeView1.SelectedNode = mySelectedNode
         mySelectedNode.Expand()
         If frm1.ListView1.SelectedItems.Count > 0 Then
