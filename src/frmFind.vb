@@ -428,7 +428,7 @@ Public Class frmFind
             searchStr = frm1.TreeView1.SelectedNode.Tag
         End Sub))
         ' The root node's Tag is "root" rather than a path, so it maps to MailPath.
-        If CStr(searchStr) = "root" Then
+        If searchStr = "root" Then
             searchStr = MailPath
         End If
 
