@@ -494,8 +494,7 @@ Public Class frmFilter
     End Sub
 
     Private Sub TreeView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TreeView1.KeyDown
-        ' 46 is Keys.Delete.
-        If e.KeyCode = 46 Then
+        If e.KeyCode = Keys.Delete Then
             Button1_Click(sender, e)
         End If
     End Sub
