@@ -264,18 +264,18 @@ Public Class frmFilter
             Exit Sub
         End If
 
-        Dim tmpstr, ChgStr As String
+        Dim headerName, ChgStr As String
         Dim CompareNode, BaseNode, ChgNode As TreeNode
         Dim chkflag As Boolean
         Select Case ComboBox1.SelectedIndex
             Case 0
-                tmpstr = "From"
+                headerName = "From"
             Case 1
-                tmpstr = "To"
+                headerName = "To"
             Case 2
-                tmpstr = "Subject"
+                headerName = "Subject"
             Case 3
-                tmpstr = "X-JPG-FOLDERNO"
+                headerName = "X-JPG-FOLDERNO"
         End Select
 
         CompareNode = TreeView1.Nodes(0)
@@ -297,9 +297,9 @@ Public Class frmFilter
         End If
         If RadioButton1.Checked = True Then
             ' New rules go to the end of their group.
-            ChgNode = BaseNode.Nodes.Add(tmpstr + ": " + TextBox1.Text)
+            ChgNode = BaseNode.Nodes.Add(headerName + ": " + TextBox1.Text)
         Else
-            ChgNode = BaseNode.Nodes.Add(tmpstr + ":X " + TextBox1.Text)
+            ChgNode = BaseNode.Nodes.Add(headerName + ":X " + TextBox1.Text)
         End If
         TreeView1.Nodes(0).Expand()
         TreeView1.SelectedNode = ChgNode
@@ -359,15 +359,15 @@ Public Class frmFilter
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim dpaths As Object
         Dim ChgNode As TreeNode
-        Dim cnt As Int32
+        Dim resp As Int32
         ChgNode = TreeView1.SelectedNode
         dpaths = Split(ChgNode.FullPath, "\")
         ' The root path has no "\", so the root cannot be deleted.
         If UBound(dpaths) < 1 Then
             Exit Sub
         End If
-        cnt = MessageBox.Show("選択中のアイテムを削除します。　　" & vbCrLf & "よろしいですか？", "質問", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-        If cnt <> MsgBoxResult.Yes Then
+        resp = MessageBox.Show("選択中のアイテムを削除します。　　" & vbCrLf & "よろしいですか？", "質問", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+        If resp <> MsgBoxResult.Yes Then
             Exit Sub
         End If
         ' Deleting a group's last rule removes the group too, so no empty group remains; a group
@@ -454,18 +454,18 @@ Public Class frmFilter
             MessageBox.Show("振り分け先フォルダが正しく設定されていません。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        Dim tmpstr As String
+        Dim headerName As String
         Dim CompareNode, BaseNode As TreeNode
         Dim chkflag As Boolean
         Select Case ComboBox1.SelectedIndex
             Case 0
-                tmpstr = "From"
+                headerName = "From"
             Case 1
-                tmpstr = "To"
+                headerName = "To"
             Case 2
-                tmpstr = "Subject"
+                headerName = "Subject"
             Case 3
-                tmpstr = "X-JPG-FOLDERNO"
+                headerName = "X-JPG-FOLDERNO"
         End Select
         CompareNode = TreeView1.Nodes(0)
         BaseNode = CompareNode
@@ -485,9 +485,9 @@ Public Class frmFilter
         End If
         If RadioButton1.Checked = True Then
             ' Rewrites the rule text in place, keeping its position in the group.
-            TreeView1.SelectedNode.Text = tmpstr + ": " + TextBox1.Text
+            TreeView1.SelectedNode.Text = headerName + ": " + TextBox1.Text
         Else
-            TreeView1.SelectedNode.Text = tmpstr + ":X " + TextBox1.Text
+            TreeView1.SelectedNode.Text = headerName + ":X " + TextBox1.Text
         End If
         BaseNode.Expand()
         EditFlag = 1
