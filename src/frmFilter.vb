@@ -32,8 +32,7 @@ Public Class frmFilter
         TreeView1.ImageList = ImageList1
         TreeView1.ImageIndex = 4
         TreeView1.SelectedImageIndex = 5
-        Dim RootNode As TreeNode
-        RootNode = TreeView1.Nodes.Add("振り分け設定")
+        TreeView1.Nodes.Add("振り分け設定")
         TreeView1.Nodes(0).ImageIndex = 0
         TreeView1.Nodes(0).SelectedImageIndex = 1
         Dim filterFile As String = System.IO.Path.Combine(MailPath, "filter.def")
@@ -96,9 +95,7 @@ Public Class frmFilter
                 ComboBox1.SelectedIndex = 1
             End If
             TextBox1.Text = PicUpAddress(SelectItem)
-            Dim ChgNode As TreeNode
-            ChgNode = NodeSelect(FilterNode, TreeView2.Nodes)
-            TreeView2.SelectedNode = ChgNode
+            TreeView2.SelectedNode = NodeSelect(FilterNode, TreeView2.Nodes)
         End If
     End Sub
 
@@ -160,14 +157,12 @@ Public Class frmFilter
             Button5.Enabled = False
             Button6.Enabled = False
             Dim ChgStr As String
-            Dim ChgNode As TreeNode
             ' Turns the parent group path into the TreeView2 path, e.g. "振り分け設定\受信箱\" becomes
             ' "vmgViewer\受信箱".
             ChgStr = TreeView1.SelectedNode.Parent.FullPath
             ChgStr = Replace(ChgStr, "振り分け設定\", "vmgViewer\")
             ChgStr = Mid(ChgStr, 1, Len(ChgStr) - 1)
-            ChgNode = NodeSelect(ChgStr, TreeView2.Nodes)
-            TreeView2.SelectedNode = ChgNode
+            TreeView2.SelectedNode = NodeSelect(ChgStr, TreeView2.Nodes)
 
             stArray = Split(TreeView1.SelectedNode.Text, ":", 2)
             ' ComboBox1 is set before TextBox1 because changing its index refills TextBox1 from
@@ -190,12 +185,10 @@ Public Class frmFilter
             Button6.Enabled = True
 
             Dim ChgStr As String
-            Dim ChgNode As TreeNode
             ChgStr = TreeView1.SelectedNode.FullPath
             ChgStr = Replace(ChgStr, "振り分け設定\", "vmgViewer\")
 
-            ChgNode = NodeSelect(ChgStr, TreeView2.Nodes)
-            TreeView2.SelectedNode = ChgNode
+            TreeView2.SelectedNode = NodeSelect(ChgStr, TreeView2.Nodes)
             ComboBox1.SelectedIndex = -1
             TextBox1.Text = ""
             Button7.Enabled = False
@@ -231,14 +224,11 @@ Public Class frmFilter
         ' Only with FilterNode set does choosing a header refill the text from the selected mail;
         ' index -1 matches no case.
         If FilterNode Is Nothing Then Exit Sub
-        Dim SelectItem As String
         Select Case ComboBox1.SelectedIndex
             Case 0
-                SelectItem = frm1.ListView1.SelectedItems(0).SubItems(2).Text
-                TextBox1.Text = PicUpAddress(SelectItem)
+                TextBox1.Text = PicUpAddress(frm1.ListView1.SelectedItems(0).SubItems(2).Text)
             Case 1
-                SelectItem = frm1.ListView1.SelectedItems(0).SubItems(3).Text
-                TextBox1.Text = PicUpAddress(SelectItem)
+                TextBox1.Text = PicUpAddress(frm1.ListView1.SelectedItems(0).SubItems(3).Text)
             Case 2
                 TextBox1.Text = frm1.ListView1.SelectedItems(0).SubItems(1).Text
             Case 3
@@ -264,7 +254,7 @@ Public Class frmFilter
             Exit Sub
         End If
 
-        Dim headerName, ChgStr As String
+        Dim headerName As String
         Dim CompareNode, BaseNode, ChgNode As TreeNode
         Dim chkflag As Boolean
         Select Case ComboBox1.SelectedIndex
@@ -290,8 +280,7 @@ Public Class frmFilter
             End If
         Next
         If chkflag = False Then
-            ChgStr = Mid(TreeView2.SelectedNode.FullPath, 11, Len(TreeView2.SelectedNode.FullPath)) + "\"
-            BaseNode = BaseNode.Nodes.Add(ChgStr)
+            BaseNode = BaseNode.Nodes.Add(Mid(TreeView2.SelectedNode.FullPath, 11, Len(TreeView2.SelectedNode.FullPath)) + "\")
             BaseNode.ImageIndex = 2
             BaseNode.SelectedImageIndex = 3
         End If
@@ -477,9 +466,7 @@ Public Class frmFilter
             End If
         Next
         If chkflag = False Then
-            Dim ChgStr As String
-            ChgStr = Mid(TreeView2.SelectedNode.FullPath, 11, Len(TreeView2.SelectedNode.FullPath))
-            BaseNode = BaseNode.Nodes.Add(ChgStr)
+            BaseNode = BaseNode.Nodes.Add(Mid(TreeView2.SelectedNode.FullPath, 11, Len(TreeView2.SelectedNode.FullPath)))
             BaseNode.ImageIndex = 2
             BaseNode.SelectedImageIndex = 3
         End If
