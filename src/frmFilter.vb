@@ -102,7 +102,6 @@ Public Class frmFilter
 
     Private Sub TreeViewBuild(ByVal path As String, ByVal node As TreeNode)
         Dim di As New DirectoryInfo(path)
-        Dim tnName As String
         Dim di2 As DirectoryInfo
         Dim amDirectories As DirectoryInfo() = di.GetDirectories()
         For Each di2 In amDirectories
@@ -112,29 +111,25 @@ Public Class frmFilter
                         Dim tnNode As TreeNode
                         ' Added under a "!" name; frmFilter_Load renames it to the bare name only
                         ' after the whole tree is built.
-                        tnName = "!受信箱"
-                        tnNode = node.Nodes.Add(tnName)
+                        tnNode = node.Nodes.Add("!受信箱")
                         Call TreeViewBuild(di2.FullName, tnNode)
                         tnNode.ImageIndex = 4
                         tnNode.SelectedImageIndex = 5
                     Case "!!!送信箱"
                         Dim tnNode As TreeNode
-                        tnName = "!送信箱"
-                        tnNode = node.Nodes.Add(tnName)
+                        tnNode = node.Nodes.Add("!送信箱")
                         Call TreeViewBuild(di2.FullName, tnNode)
                         tnNode.ImageIndex = 6
                         tnNode.SelectedImageIndex = 7
                     Case "!!ごみ箱"
                         Dim tnNode As TreeNode
-                        tnName = "ごみ箱"
-                        tnNode = node.Nodes.Add(tnName)
+                        tnNode = node.Nodes.Add("ごみ箱")
                         Call TreeViewBuild(di2.FullName, tnNode)
                         tnNode.ImageIndex = 3
                         tnNode.SelectedImageIndex = 3
                     Case Else
                         Dim tnNode As TreeNode
-                        tnName = di2.Name
-                        tnNode = node.Nodes.Add(tnName)
+                        tnNode = node.Nodes.Add(di2.Name)
                         Call TreeViewBuild(di2.FullName, tnNode)
                 End Select
             End If
