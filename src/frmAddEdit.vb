@@ -499,8 +499,8 @@ JUMP1:
     End Sub
 
     Private Sub menuSearch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles menuSearch.Click, menu2Search.Click
-        Dim AddEdit As New frmAddSearch
-        AddEdit.ShowDialog(Me)
+        Dim AddSearch As New frmAddSearch
+        AddSearch.ShowDialog(Me)
     End Sub
 
     Private Sub menu2SelAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles menu2SelAll.Click
