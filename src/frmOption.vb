@@ -243,14 +243,14 @@ Public Class frmOption
 
 #Region "O.K"
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim optSubjectEdit As Integer
+        Dim subjectByte As Integer
 
         '件名サイズバイト数を設定する時の入力チェック
         If SubjectEdit.Checked = True Then
             ' Val gives 0 for empty or non-numeric text, so it is rejected. It reads leading
             ' digits, e.g. "1a" gives 1. MaxLength 2 caps input at 99.
-            optSubjectEdit = Val(txtSubjectByte.Text)
-            If optSubjectEdit < 1 Or optSubjectEdit > 50 Then
+            subjectByte = Val(txtSubjectByte.Text)
+            If subjectByte < 1 Or subjectByte > 50 Then
                 MessageBox.Show("1 ～ 50の間で設定して下さい．．．　　", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 ' Index 1 is the tab holding txtSubjectByte. Nothing has been saved yet when this
                 ' exits.
@@ -309,8 +309,8 @@ Public Class frmOption
                         "Option", "SubjectEdit", "1")
             optSubject = "1"
             SaveSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
-                        "Option", "SubjectByte", CStr(optSubjectEdit))
-            optSubjectByte = CStr(optSubjectEdit)
+                        "Option", "SubjectByte", CStr(subjectByte))
+            optSubjectByte = CStr(subjectByte)
         Else
             SaveSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                         "Option", "SubjectEdit", "0")
