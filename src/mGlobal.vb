@@ -101,7 +101,6 @@ Module mGlobal
     Public HtmlFile As String
     Public Function RealPathGet(ByVal TreePath As String) As String
 
-        Dim r_alPath As String
         Dim wfolder, wfile As String
 
         wfile = Mid(TreePath, InStr(TreePath, "\") + 1, Len(TreePath))
@@ -113,9 +112,7 @@ Module mGlobal
             wfile = "!!" + wfile
         End If
 
-        r_alPath = System.IO.Path.Combine(mGlobal.MailPath, wfile)
-
-        Return r_alPath
+        Return System.IO.Path.Combine(mGlobal.MailPath, wfile)
 
     End Function
 
@@ -148,7 +145,6 @@ Module mGlobal
 
 
         Dim childNode As TreeNode = rootNode
-        Dim childNodeCount As Integer
 
 
         For Each childNode In rootNode.Nodes
@@ -156,9 +152,7 @@ Module mGlobal
                 mySelectedNode = childNode
             End If
 
-            childNodeCount = childNode.GetNodeCount(False)
-
-            If childNodeCount > 0 Then
+            If childNode.GetNodeCount(False) > 0 Then
 
                 rootNode = childNode
                 nodeSearch(rootNode, nodeFullpath)
@@ -186,8 +180,7 @@ Module mGlobal
         strDate = Replace(strDate, " (JST)", "")
         strDate = Replace(strDate, " ", "", compare:=CompareMethod.Binary, count:=1)
 
-        Dim retDate As String = DateTime.ParseExact(strDate, formatList, System.Globalization.DateTimeFormatInfo.InvariantInfo, System.Globalization.DateTimeStyles.None)
-        Return retDate
+        Return DateTime.ParseExact(strDate, formatList, System.Globalization.DateTimeFormatInfo.InvariantInfo, System.Globalization.DateTimeStyles.None)
     End Function
     Public Function PicUpAddress(ByVal strAddress As String) As String
 
@@ -421,21 +414,17 @@ Module mGlobal
                 End If
             End If
             If optPrintH2 = "1" Then
-                Dim aaa As String
                 If frm1.ListView1.SelectedItems.Count = 0 Then
                     soyouji = soyouji & "差出人：<br>"
                 Else
-                    aaa = System.Text.RegularExpressions.Regex.Replace(frm1.ListView1.SelectedItems(0).SubItems(2).Text, "([0-9A-Za-z._-]+@([\w.-]+\.)+\w+[0-9A-Za-z._-]+)", "<a href=mailto:'$1'>$1</a>", System.Text.RegularExpressions.RegexOptions.Compiled)
-                    soyouji = soyouji & "差出人：" & aaa & "<br>"
+                    soyouji = soyouji & "差出人：" & System.Text.RegularExpressions.Regex.Replace(frm1.ListView1.SelectedItems(0).SubItems(2).Text, "([0-9A-Za-z._-]+@([\w.-]+\.)+\w+[0-9A-Za-z._-]+)", "<a href=mailto:'$1'>$1</a>", System.Text.RegularExpressions.RegexOptions.Compiled) & "<br>"
                 End If
             End If
             If optPrintH3 = "1" Then
-                Dim aaa As String
                 If frm1.ListView1.SelectedItems.Count = 0 Then
                     soyouji = soyouji & "宛先：<br>"
                 Else
-                    aaa = System.Text.RegularExpressions.Regex.Replace(frm1.ListView1.SelectedItems(0).SubItems(3).Text, "([0-9A-Za-z._-]+@([\w.-]+\.)+\w+[0-9A-Za-z._-]+)", "<a href=mailto:'$1'>$1</a>", System.Text.RegularExpressions.RegexOptions.Compiled)
-                    soyouji = soyouji & "宛先：" & aaa & "<br>"
+                    soyouji = soyouji & "宛先：" & System.Text.RegularExpressions.Regex.Replace(frm1.ListView1.SelectedItems(0).SubItems(3).Text, "([0-9A-Za-z._-]+@([\w.-]+\.)+\w+[0-9A-Za-z._-]+)", "<a href=mailto:'$1'>$1</a>", System.Text.RegularExpressions.RegexOptions.Compiled) & "<br>"
                 End If
             End If
 
