@@ -272,8 +272,8 @@ Module mGlobal
             '新しい配列と古い配列の重複する部分でXORをとって混ぜる
             Dim newBytesIdx As Integer = 0
             For i As Integer = newSize To bytes.Length - 1
-                newBytes(newBytesIdx) = CType(newBytes(newBytesIdx) Xor _
-                    bytes(i), Byte)
+                newBytes(newBytesIdx) = newBytes(newBytesIdx) Xor _
+                    bytes(i)
                 newBytesIdx = newBytesIdx + 1
                 If newBytesIdx >= newBytes.Length Then
                     newBytesIdx = 0
