@@ -33,7 +33,6 @@ Module mGlobal
         ' 詳細：帰ってきたアイコンを ImageList にセットする
         ' 返値：なし
         ' 
-        Dim dwRet As IntPtr
         Dim info As New SHFILEINFO
 
         info.szDisplayName = New String(Chr(0), 260)
@@ -41,7 +40,7 @@ Module mGlobal
 
         Dim icon As System.Drawing.Icon
 
-        dwRet = SHGetFileInfo(FilePath, 0, info, Marshal.SizeOf(info), SHGFI_ICON Or SHGFI_SMALLICON)
+        SHGetFileInfo(FilePath, 0, info, Marshal.SizeOf(info), SHGFI_ICON Or SHGFI_SMALLICON)
 
         icon = System.Drawing.Icon.FromHandle(info.hIcon)
 
