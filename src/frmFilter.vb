@@ -32,8 +32,7 @@ Public Class frmFilter
         TreeView1.ImageList = ImageList1
         TreeView1.ImageIndex = 4
         TreeView1.SelectedImageIndex = 5
-        Dim RootNode As TreeNode
-        RootNode = TreeView1.Nodes.Add("振り分け設定")
+        TreeView1.Nodes.Add("振り分け設定")
         TreeView1.Nodes(0).ImageIndex = 0
         TreeView1.Nodes(0).SelectedImageIndex = 1
         Dim filterFile As String = System.IO.Path.Combine(MailPath, "filter.def")
@@ -96,16 +95,13 @@ Public Class frmFilter
                 ComboBox1.SelectedIndex = 1
             End If
             TextBox1.Text = PicUpAddress(SelectItem)
-            Dim ChgNode As TreeNode
-            ChgNode = NodeSelect(FilterNode, TreeView2.Nodes)
-            TreeView2.SelectedNode = ChgNode
+            TreeView2.SelectedNode = NodeSelect(FilterNode, TreeView2.Nodes)
         End If
     End Sub
 
 
     Private Sub TreeViewBuild(ByVal path As String, ByVal node As TreeNode)
         Dim di As New DirectoryInfo(path)
-        Dim tnName As String
         Dim di2 As DirectoryInfo
         Dim amDirectories As DirectoryInfo() = di.GetDirectories()
         For Each di2 In amDirectories
@@ -115,29 +111,25 @@ Public Class frmFilter
                         Dim tnNode As TreeNode
                         ' Added under a "!" name; frmFilter_Load renames it to the bare name only
                         ' after the whole tree is built.
-                        tnName = "!受信箱"
-                        tnNode = node.Nodes.Add(tnName)
+                        tnNode = node.Nodes.Add("!受信箱")
                         Call TreeViewBuild(di2.FullName, tnNode)
                         tnNode.ImageIndex = 4
                         tnNode.SelectedImageIndex = 5
                     Case "!!!送信箱"
                         Dim tnNode As TreeNode
-                        tnName = "!送信箱"
-                        tnNode = node.Nodes.Add(tnName)
+                        tnNode = node.Nodes.Add("!送信箱")
                         Call TreeViewBuild(di2.FullName, tnNode)
                         tnNode.ImageIndex = 6
                         tnNode.SelectedImageIndex = 7
                     Case "!!ごみ箱"
                         Dim tnNode As TreeNode
-                        tnName = "ごみ箱"
-                        tnNode = node.Nodes.Add(tnName)
+                        tnNode = node.Nodes.Add("ごみ箱")
                         Call TreeViewBuild(di2.FullName, tnNode)
                         tnNode.ImageIndex = 3
                         tnNode.SelectedImageIndex = 3
                     Case Else
                         Dim tnNode As TreeNode
-                        tnName = di2.Name
-                        tnNode = node.Nodes.Add(tnName)
+                        tnNode = node.Nodes.Add(di2.Name)
                         Call TreeViewBuild(di2.FullName, tnNode)
                 End Select
             End If
@@ -160,14 +152,12 @@ Public Class frmFilter
             Button5.Enabled = False
             Button6.Enabled = False
             Dim ChgStr As String
-            Dim ChgNode As TreeNode
             ' Turns the parent group path into the TreeView2 path, e.g. "振り分け設定\受信箱\" becomes
             ' "vmgViewer\受信箱".
             ChgStr = TreeView1.SelectedNode.Parent.FullPath
             ChgStr = Replace(ChgStr, "振り分け設定\", "vmgViewer\")
             ChgStr = Mid(ChgStr, 1, Len(ChgStr) - 1)
-            ChgNode = NodeSelect(ChgStr, TreeView2.Nodes)
-            TreeView2.SelectedNode = ChgNode
+            TreeView2.SelectedNode = NodeSelect(ChgStr, TreeView2.Nodes)
 
             stArray = Split(TreeView1.SelectedNode.Text, ":", 2)
             ' ComboBox1 is set before TextBox1 because changing its index refills TextBox1 from
@@ -190,12 +180,10 @@ Public Class frmFilter
             Button6.Enabled = True
 
             Dim ChgStr As String
-            Dim ChgNode As TreeNode
             ChgStr = TreeView1.SelectedNode.FullPath
             ChgStr = Replace(ChgStr, "振り分け設定\", "vmgViewer\")
 
-            ChgNode = NodeSelect(ChgStr, TreeView2.Nodes)
-            TreeView2.SelectedNode = ChgNode
+            TreeView2.SelectedNode = NodeSelect(ChgStr, TreeView2.Nodes)
             ComboBox1.SelectedIndex = -1
             TextBox1.Text = ""
             Button7.Enabled = False
@@ -231,14 +219,11 @@ Public Class frmFilter
         ' Only with FilterNode set does choosing a header refill the text from the selected mail;
         ' index -1 matches no case.
         If FilterNode Is Nothing Then Exit Sub
-        Dim SelectItem As String
         Select Case ComboBox1.SelectedIndex
             Case 0
-                SelectItem = frm1.ListView1.SelectedItems(0).SubItems(2).Text
-                TextBox1.Text = PicUpAddress(SelectItem)
+                TextBox1.Text = PicUpAddress(frm1.ListView1.SelectedItems(0).SubItems(2).Text)
             Case 1
-                SelectItem = frm1.ListView1.SelectedItems(0).SubItems(3).Text
-                TextBox1.Text = PicUpAddress(SelectItem)
+                TextBox1.Text = PicUpAddress(frm1.ListView1.SelectedItems(0).SubItems(3).Text)
             Case 2
                 TextBox1.Text = frm1.ListView1.SelectedItems(0).SubItems(1).Text
             Case 3
@@ -264,18 +249,18 @@ Public Class frmFilter
             Exit Sub
         End If
 
-        Dim tmpstr, ChgStr As String
+        Dim headerName As String
         Dim CompareNode, BaseNode, ChgNode As TreeNode
         Dim chkflag As Boolean
         Select Case ComboBox1.SelectedIndex
             Case 0
-                tmpstr = "From"
+                headerName = "From"
             Case 1
-                tmpstr = "To"
+                headerName = "To"
             Case 2
-                tmpstr = "Subject"
+                headerName = "Subject"
             Case 3
-                tmpstr = "X-JPG-FOLDERNO"
+                headerName = "X-JPG-FOLDERNO"
         End Select
 
         CompareNode = TreeView1.Nodes(0)
@@ -290,16 +275,15 @@ Public Class frmFilter
             End If
         Next
         If chkflag = False Then
-            ChgStr = Mid(TreeView2.SelectedNode.FullPath, 11, Len(TreeView2.SelectedNode.FullPath)) + "\"
-            BaseNode = BaseNode.Nodes.Add(ChgStr)
+            BaseNode = BaseNode.Nodes.Add(Mid(TreeView2.SelectedNode.FullPath, 11, Len(TreeView2.SelectedNode.FullPath)) + "\")
             BaseNode.ImageIndex = 2
             BaseNode.SelectedImageIndex = 3
         End If
         If RadioButton1.Checked = True Then
             ' New rules go to the end of their group.
-            ChgNode = BaseNode.Nodes.Add(tmpstr + ": " + TextBox1.Text)
+            ChgNode = BaseNode.Nodes.Add(headerName + ": " + TextBox1.Text)
         Else
-            ChgNode = BaseNode.Nodes.Add(tmpstr + ":X " + TextBox1.Text)
+            ChgNode = BaseNode.Nodes.Add(headerName + ":X " + TextBox1.Text)
         End If
         TreeView1.Nodes(0).Expand()
         TreeView1.SelectedNode = ChgNode
@@ -359,15 +343,15 @@ Public Class frmFilter
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim dpaths As Object
         Dim ChgNode As TreeNode
-        Dim cnt As Int32
+        Dim resp As Int32
         ChgNode = TreeView1.SelectedNode
         dpaths = Split(ChgNode.FullPath, "\")
         ' The root path has no "\", so the root cannot be deleted.
         If UBound(dpaths) < 1 Then
             Exit Sub
         End If
-        cnt = MessageBox.Show("選択中のアイテムを削除します。　　" & vbCrLf & "よろしいですか？", "質問", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-        If cnt <> MsgBoxResult.Yes Then
+        resp = MessageBox.Show("選択中のアイテムを削除します。　　" & vbCrLf & "よろしいですか？", "質問", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+        If resp <> MsgBoxResult.Yes Then
             Exit Sub
         End If
         ' Deleting a group's last rule removes the group too, so no empty group remains; a group
@@ -454,18 +438,18 @@ Public Class frmFilter
             MessageBox.Show("振り分け先フォルダが正しく設定されていません。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        Dim tmpstr As String
+        Dim headerName As String
         Dim CompareNode, BaseNode As TreeNode
         Dim chkflag As Boolean
         Select Case ComboBox1.SelectedIndex
             Case 0
-                tmpstr = "From"
+                headerName = "From"
             Case 1
-                tmpstr = "To"
+                headerName = "To"
             Case 2
-                tmpstr = "Subject"
+                headerName = "Subject"
             Case 3
-                tmpstr = "X-JPG-FOLDERNO"
+                headerName = "X-JPG-FOLDERNO"
         End Select
         CompareNode = TreeView1.Nodes(0)
         BaseNode = CompareNode
@@ -477,25 +461,22 @@ Public Class frmFilter
             End If
         Next
         If chkflag = False Then
-            Dim ChgStr As String
-            ChgStr = Mid(TreeView2.SelectedNode.FullPath, 11, Len(TreeView2.SelectedNode.FullPath))
-            BaseNode = BaseNode.Nodes.Add(ChgStr)
+            BaseNode = BaseNode.Nodes.Add(Mid(TreeView2.SelectedNode.FullPath, 11, Len(TreeView2.SelectedNode.FullPath)))
             BaseNode.ImageIndex = 2
             BaseNode.SelectedImageIndex = 3
         End If
         If RadioButton1.Checked = True Then
             ' Rewrites the rule text in place, keeping its position in the group.
-            TreeView1.SelectedNode.Text = tmpstr + ": " + TextBox1.Text
+            TreeView1.SelectedNode.Text = headerName + ": " + TextBox1.Text
         Else
-            TreeView1.SelectedNode.Text = tmpstr + ":X " + TextBox1.Text
+            TreeView1.SelectedNode.Text = headerName + ":X " + TextBox1.Text
         End If
         BaseNode.Expand()
         EditFlag = 1
     End Sub
 
     Private Sub TreeView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TreeView1.KeyDown
-        ' 46 is Keys.Delete.
-        If e.KeyCode = 46 Then
+        If e.KeyCode = Keys.Delete Then
             Button1_Click(sender, e)
         End If
     End Sub

@@ -31,50 +31,50 @@ Public Class frmFind
         'クラスフォームに本フォームを登録
         frm2 = Me
 
-        Dim str0 As String
-        Dim str1 As String
-        Dim str2 As String
-        Dim str3 As String
-        Dim str4 As String
-        Dim str5 As String
-        Dim str6 As String
-        Dim str7 As String
+        Dim searchX As String
+        Dim searchY As String
+        Dim searchCol2 As String
+        Dim searchCol3 As String
+        Dim searchHeight As String
+        Dim searchWidth As String
+        Dim searchCol0 As String
+        Dim searchCol1 As String
 
-        str0 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchX = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                       "Settings", "SearchX", "")
-        str1 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchY = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                       "Settings", "SearchY", "")
-        str4 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchHeight = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                         "Settings", "SearchHeight", "")
-        str5 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchWidth = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                         "Settings", "SearchWidth", "")
-        str6 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchCol0 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                         "Settings", "SearchCol0", "")
-        str7 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchCol1 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                         "Settings", "SearchCol1", "")
-        str2 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchCol2 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                           "Settings", "SearchCol2", "")
-        str3 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
+        searchCol3 = GetSetting(System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, _
                           "Settings", "SearchCol3", "")
         ' SearchX/SearchY and SearchCol0 to SearchCol3 are always saved together in
         ' frmFind_Closed, so only the first key of each group is tested. Column 4 is never
         ' restored and keeps its designer width of 0.
-        If str0 <> "" Then
-            Me.Location = New Point(CInt(str0), CInt(str1))
+        If searchX <> "" Then
+            Me.Location = New Point(CInt(searchX), CInt(searchY))
         Else
             Me.Location = New Point(frm1.Location.X + 100, frm1.Location.Y + 80)
         End If
-        If str4 <> "" Then
-            Me.Height = CInt(str4)
+        If searchHeight <> "" Then
+            Me.Height = CInt(searchHeight)
         End If
-        If str5 <> "" Then
-            Me.Width = CInt(str5)
+        If searchWidth <> "" Then
+            Me.Width = CInt(searchWidth)
         End If
-        If str6 <> "" Then
-            Me.ListView1.Columns(0).Width = CInt(str6)
-            Me.ListView1.Columns(1).Width = CInt(str7)
-            Me.ListView1.Columns(2).Width = CInt(str2)
-            Me.ListView1.Columns(3).Width = CInt(str3)
+        If searchCol0 <> "" Then
+            Me.ListView1.Columns(0).Width = CInt(searchCol0)
+            Me.ListView1.Columns(1).Width = CInt(searchCol1)
+            Me.ListView1.Columns(2).Width = CInt(searchCol2)
+            Me.ListView1.Columns(3).Width = CInt(searchCol3)
         End If
 
         listViewItemSorter = New ListViewItemComparer()
@@ -115,12 +115,12 @@ Public Class frmFind
     End Sub
 
     Private Sub frmFind_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
-        Dim str0 As String
-        str0 = frm1.TreeView1.SelectedNode.FullPath
+        Dim folderPath As String
+        folderPath = frm1.TreeView1.SelectedNode.FullPath
         ' Drops the first path segment. "vmgViewer\Inbox\Work" has its "\" at 10 of 20 characters,
         ' so the last 10 remain: "Inbox\Work". A path with no "\" is kept whole.
-        str0 = Strings.Right(str0, Len(str0) - InStr(str0, "\"))
-        Me.Text = "検索 [" & str0 & "]"
+        folderPath = Strings.Right(folderPath, Len(folderPath) - InStr(folderPath, "\"))
+        Me.Text = "検索 [" & folderPath & "]"
         Me.Refresh()
         If Me.ListView1.Items.Count = 0 Then
             frm2.ComboBox2.Focus()
@@ -188,10 +188,8 @@ Public Class frmFind
             Exit Sub
         End If
 
-        Dim sss As String
         ' nodeSearch leaves the matching tree node in mySelectedNode.
-        sss = "vmgViewer\" & Me.ListView1.Items(lst1.Index).SubItems(3).Text
-        nodeSearch(frm1.TreeView1.Nodes(0), sss)
+        nodeSearch(frm1.TreeView1.Nodes(0), "vmgViewer\" & Me.ListView1.Items(lst1.Index).SubItems(3).Text)
         frm1.TreeView1.SelectedNode = mySelectedNode
         mySelectedNode.Expand()
         frm1.ListView1.SelectedItems.Clear()
@@ -336,9 +334,7 @@ Public Class frmFind
             Exit Sub
         End If
 
-        Dim sss As String
-        sss = "vmgViewer\" & Me.ListView1.Items(lst1.Index).SubItems(3).Text
-        nodeSearch(frm1.TreeView1.Nodes(0), sss)
+        nodeSearch(frm1.TreeView1.Nodes(0), "vmgViewer\" & Me.ListView1.Items(lst1.Index).SubItems(3).Text)
         frm1.TreeView1.SelectedNode = mySelectedNode
         mySelectedNode.Expand()
         If frm1.ListView1.SelectedItems.Count > 0 Then
@@ -410,7 +406,7 @@ Public Class frmFind
         Dim ii As Integer
         Dim searchStr As String
         Dim scrVmgViewerPath As String
-        Dim sss As String
+        Dim targetStr As String
         Dim strArray() As String
         Dim found As Boolean
         Dim subject As String
@@ -421,8 +417,8 @@ Public Class frmFind
         Dim coreData As Object
         Dim bodyArray As Object
         Dim myFolder As String
-        Dim subj1 As String
-        Dim fromSw As String
+        Dim fromName As String
+        Dim fromDisplay As String
 
         Dim targetFiles As New ArrayList
 
@@ -432,7 +428,7 @@ Public Class frmFind
             searchStr = frm1.TreeView1.SelectedNode.Tag
         End Sub))
         ' The root node's Tag is "root" rather than a path, so it maps to MailPath.
-        If CStr(searchStr) = "root" Then
+        If searchStr = "root" Then
             searchStr = MailPath
         End If
 
@@ -506,20 +502,20 @@ Public Class frmFind
                     subject = "(No Subject)"
                 End If
                 fromStr = PicUpAddress(coreData(1))
-                subj1 = ""
+                fromName = ""
                 ' AddArray and NameArray are parallel. A known address is shown as "Name
                 ' <address>", otherwise the raw From value is shown.
                 For ii = 0 To AddArray.Count - 1
                     If AddArray(ii) = fromStr Then
-                        subj1 = CStr(NameArray(ii))
+                        fromName = CStr(NameArray(ii))
                         Exit For
                     End If
                 Next
-                If subj1 = "" Then
-                    fromSw = Replace(coreData(1), "From: ", "", 1, 6)
+                If fromName = "" Then
+                    fromDisplay = Replace(coreData(1), "From: ", "", 1, 6)
                 Else
-                    fromStr = subj1 & " <" & fromStr & ">"
-                    fromSw = fromStr
+                    fromStr = fromName & " <" & fromStr & ">"
+                    fromDisplay = fromStr
                 End If
                 ' A bare "date:" means no Date value, shown as blank.
                 If coreData(2) = "date:" Then
@@ -561,15 +557,15 @@ Public Class frmFind
                         If frm2.RadioButton1.Checked = True Or frm2.RadioButton2.Checked = True Then
                             '検索対象に件名が含まれる場合
                             If frm2.CheckBox1.Checked = False Then
-                                sss = subject.ToLower
+                                targetStr = subject.ToLower
                             Else
-                                sss = subject
+                                targetStr = subject
                             End If
                             If frm2.CheckBox2.Checked = False Then
-                                sss = StrConv(sss, vbWide, 0)
+                                targetStr = StrConv(targetStr, vbWide, 0)
                             End If
                             For ii = 0 To UBound(strArray)
-                                If InStr(sss, strArray(ii)) > 0 Then
+                                If InStr(targetStr, strArray(ii)) > 0 Then
                                     '検索文字列が1つでもあればFound
                                     found = True
                                     Exit For
@@ -579,15 +575,15 @@ Public Class frmFind
                         If frm2.RadioButton1.Checked = True Or frm2.RadioButton3.Checked = True Then
                             '検索対象に本文が含まれる場合
                             If frm2.CheckBox1.Checked = False Then
-                                sss = searchStr.ToLower
+                                targetStr = searchStr.ToLower
                             Else
-                                sss = searchStr
+                                targetStr = searchStr
                             End If
                             If frm2.CheckBox2.Checked = False Then
-                                sss = StrConv(sss, vbWide, 0)
+                                targetStr = StrConv(targetStr, vbWide, 0)
                             End If
                             For ii = 0 To UBound(strArray)
-                                If InStr(sss, strArray(ii)) > 0 Then
+                                If InStr(targetStr, strArray(ii)) > 0 Then
                                     '検索文字列が1つでもあればFound
                                     found = True
                                     Exit For
@@ -600,32 +596,32 @@ Public Class frmFind
                         If frm2.RadioButton1.Checked = True Then
                             '検索対象に件名と本文が含まれる場合
                             If frm2.CheckBox1.Checked = False Then
-                                sss = subject.ToLower & searchStr.ToLower
+                                targetStr = subject.ToLower & searchStr.ToLower
                             Else
-                                sss = subject & searchStr
+                                targetStr = subject & searchStr
                             End If
                         End If
                         If frm2.RadioButton2.Checked = True Then
                             '検索対象に件名が含まれる場合
                             If frm2.CheckBox1.Checked = False Then
-                                sss = subject.ToLower
+                                targetStr = subject.ToLower
                             Else
-                                sss = subject
+                                targetStr = subject
                             End If
                         End If
                         If frm2.RadioButton3.Checked = True Then
                             '検索対象に本文が含まれる場合
                             If frm2.CheckBox1.Checked = False Then
-                                sss = searchStr.ToLower
+                                targetStr = searchStr.ToLower
                             Else
-                                sss = searchStr
+                                targetStr = searchStr
                             End If
                         End If
                         If frm2.CheckBox2.Checked = False Then
-                            sss = StrConv(sss, vbWide, 0)
+                            targetStr = StrConv(targetStr, vbWide, 0)
                         End If
                         For ii = 0 To UBound(strArray)
-                            If InStr(sss, strArray(ii)) = 0 Then
+                            If InStr(targetStr, strArray(ii)) = 0 Then
                                 '検索文字列が1つでも無ければNot Found
                                 found = False
                                 Exit For
@@ -641,7 +637,7 @@ Public Class frmFind
                     If frm2.ComboBox1.SelectedIndex = 0 Or Val(xvmgviewerstatus) = frm2.ComboBox1.SelectedIndex _
                         Or frm2.ComboBox1.SelectedIndex = 7 And Val(xvmgviewerstatus) <> 0 Then
                         frm2.Invoke(New MethodInvoker(Sub()
-                            frm2.ListView1.Items.Add(New System.Windows.Forms.ListViewItem(New String() {subject, fromSw, dateStr, myFolder, messageId}))
+                            frm2.ListView1.Items.Add(New System.Windows.Forms.ListViewItem(New String() {subject, fromDisplay, dateStr, myFolder, messageId}))
                             frm2.Label4.Text = CStr(frm2.ListView1.Items.Count)
                             frm2.Label4.Refresh()
                         End Sub))

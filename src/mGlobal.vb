@@ -33,7 +33,6 @@ Module mGlobal
         ' 詳細：帰ってきたアイコンを ImageList にセットする
         ' 返値：なし
         ' 
-        Dim dwRet As IntPtr
         Dim info As New SHFILEINFO
 
         info.szDisplayName = New String(Chr(0), 260)
@@ -41,7 +40,7 @@ Module mGlobal
 
         Dim icon As System.Drawing.Icon
 
-        dwRet = SHGetFileInfo(FilePath, 0, info, Marshal.SizeOf(info), SHGFI_ICON Or SHGFI_SMALLICON)
+        SHGetFileInfo(FilePath, 0, info, Marshal.SizeOf(info), SHGFI_ICON Or SHGFI_SMALLICON)
 
         icon = System.Drawing.Icon.FromHandle(info.hIcon)
 
@@ -101,7 +100,6 @@ Module mGlobal
     Public HtmlFile As String
     Public Function RealPathGet(ByVal TreePath As String) As String
 
-        Dim r_alPath As String
         Dim wfolder, wfile As String
 
         wfile = Mid(TreePath, InStr(TreePath, "\") + 1, Len(TreePath))
@@ -113,9 +111,7 @@ Module mGlobal
             wfile = "!!" + wfile
         End If
 
-        r_alPath = System.IO.Path.Combine(mGlobal.MailPath, wfile)
-
-        Return r_alPath
+        Return System.IO.Path.Combine(mGlobal.MailPath, wfile)
 
     End Function
 
@@ -148,7 +144,6 @@ Module mGlobal
 
 
         Dim childNode As TreeNode = rootNode
-        Dim childNodeCount As Integer
 
 
         For Each childNode In rootNode.Nodes
@@ -156,9 +151,7 @@ Module mGlobal
                 mySelectedNode = childNode
             End If
 
-            childNodeCount = childNode.GetNodeCount(False)
-
-            If childNodeCount > 0 Then
+            If childNode.GetNodeCount(False) > 0 Then
 
                 rootNode = childNode
                 nodeSearch(rootNode, nodeFullpath)
@@ -186,8 +179,7 @@ Module mGlobal
         strDate = Replace(strDate, " (JST)", "")
         strDate = Replace(strDate, " ", "", compare:=CompareMethod.Binary, count:=1)
 
-        Dim retDate As String = DateTime.ParseExact(strDate, formatList, System.Globalization.DateTimeFormatInfo.InvariantInfo, System.Globalization.DateTimeStyles.None)
-        Return retDate
+        Return DateTime.ParseExact(strDate, formatList, System.Globalization.DateTimeFormatInfo.InvariantInfo, System.Globalization.DateTimeStyles.None)
     End Function
     Public Function PicUpAddress(ByVal strAddress As String) As String
 
@@ -279,8 +271,8 @@ Module mGlobal
             '新しい配列と古い配列の重複する部分でXORをとって混ぜる
             Dim newBytesIdx As Integer = 0
             For i As Integer = newSize To bytes.Length - 1
-                newBytes(newBytesIdx) = CType(newBytes(newBytesIdx) Xor _
-                    bytes(i), Byte)
+                newBytes(newBytesIdx) = newBytes(newBytesIdx) Xor _
+                    bytes(i)
                 newBytesIdx = newBytesIdx + 1
                 If newBytesIdx >= newBytes.Length Then
                     newBytesIdx = 0
@@ -421,21 +413,17 @@ Module mGlobal
                 End If
             End If
             If optPrintH2 = "1" Then
-                Dim aaa As String
                 If frm1.ListView1.SelectedItems.Count = 0 Then
                     soyouji = soyouji & "差出人：<br>"
                 Else
-                    aaa = System.Text.RegularExpressions.Regex.Replace(frm1.ListView1.SelectedItems(0).SubItems(2).Text, "([0-9A-Za-z._-]+@([\w.-]+\.)+\w+[0-9A-Za-z._-]+)", "<a href=mailto:'$1'>$1</a>", System.Text.RegularExpressions.RegexOptions.Compiled)
-                    soyouji = soyouji & "差出人：" & aaa & "<br>"
+                    soyouji = soyouji & "差出人：" & System.Text.RegularExpressions.Regex.Replace(frm1.ListView1.SelectedItems(0).SubItems(2).Text, "([0-9A-Za-z._-]+@([\w.-]+\.)+\w+[0-9A-Za-z._-]+)", "<a href=mailto:'$1'>$1</a>", System.Text.RegularExpressions.RegexOptions.Compiled) & "<br>"
                 End If
             End If
             If optPrintH3 = "1" Then
-                Dim aaa As String
                 If frm1.ListView1.SelectedItems.Count = 0 Then
                     soyouji = soyouji & "宛先：<br>"
                 Else
-                    aaa = System.Text.RegularExpressions.Regex.Replace(frm1.ListView1.SelectedItems(0).SubItems(3).Text, "([0-9A-Za-z._-]+@([\w.-]+\.)+\w+[0-9A-Za-z._-]+)", "<a href=mailto:'$1'>$1</a>", System.Text.RegularExpressions.RegexOptions.Compiled)
-                    soyouji = soyouji & "宛先：" & aaa & "<br>"
+                    soyouji = soyouji & "宛先：" & System.Text.RegularExpressions.Regex.Replace(frm1.ListView1.SelectedItems(0).SubItems(3).Text, "([0-9A-Za-z._-]+@([\w.-]+\.)+\w+[0-9A-Za-z._-]+)", "<a href=mailto:'$1'>$1</a>", System.Text.RegularExpressions.RegexOptions.Compiled) & "<br>"
                 End If
             End If
 
