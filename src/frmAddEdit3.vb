@@ -20,8 +20,7 @@ Public Class frmAddEdit3
             MessageBox.Show("氏名にカンマ（,）は使えません。", "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
-        Dim filename As String = Path.Combine(MailPath, "address.txt")
-        Dim sw As New StreamWriter(filename, True, System.Text.Encoding.GetEncoding(932))
+        Dim sw As New StreamWriter(Path.Combine(MailPath, "address.txt"), True, System.Text.Encoding.GetEncoding(932))
         sw.Write(TextBox2.Text & "," & TextBox1.Text & Chr(&HD) & Chr(&HA))
         sw.Close()
         retAddAdd = "ok"
