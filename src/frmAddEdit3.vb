@@ -21,7 +21,7 @@ Public Class frmAddEdit3
             Exit Sub
         End If
         Dim sw As New StreamWriter(Path.Combine(MailPath, "address.txt"), True, System.Text.Encoding.GetEncoding(932))
-        sw.Write(TextBox2.Text & "," & TextBox1.Text & Chr(&HD) & Chr(&HA))
+        sw.Write(TextBox2.Text & "," & TextBox1.Text & vbCrLf)
         sw.Close()
         retAddAdd = "ok"
         Me.DialogResult = DialogResult.OK
