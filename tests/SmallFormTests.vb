@@ -1,6 +1,6 @@
 Imports System.Threading
 
-Public Class FormTests7
+Public Class SmallFormTests
 
     ' 起動パスワードを設定した設定ストア（frmOption の O.K と同じ保存の仕方）
     Private Shared Sub StorePassword(ByVal pw As String)
