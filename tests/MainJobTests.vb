@@ -40,8 +40,7 @@ Public Class MainJobTests
     End Function
 
     Private Shared Function Lines(ByVal ParamArray parts() As String) As String()
-        Dim p = Path.Combine(Store, Path.Combine(parts))
-        Return File.ReadAllLines(p, Sjis)
+        Return File.ReadAllLines(Path.Combine(Store, Path.Combine(parts)), Sjis)
     End Function
 
     ' Ctrl+click on the rows, as a user picks mails without opening them.
