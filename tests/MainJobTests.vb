@@ -129,7 +129,7 @@ Public Class MainJobTests
         File.WriteAllText(Path.Combine(Store, "filter.def"), String.Concat(rules.Select(Function(r) Replace(r, "|", vbTab) & vbCrLf)), Sjis)
     End Sub
 
-    '----- 1. saving -----
+    '----- saving -----
 
     <Fact>
     Public Sub SaveFolderAsVmgNumberedVmgAndEml()
@@ -232,7 +232,7 @@ Public Class MainJobTests
             End Sub)
     End Sub
 
-    '----- 2. mail operations -----
+    '----- mail operations -----
 
     <Fact>
     Public Sub DeleteMailsToTrashThenForGood()
@@ -295,7 +295,7 @@ Public Class MainJobTests
             End Sub)
     End Sub
 
-    '----- 3. folders -----
+    '----- folders -----
 
     <Fact>
     Public Sub NewFolderThenF2RenameCarriesItsRules()
@@ -427,7 +427,7 @@ Public Class MainJobTests
             End Sub)
     End Sub
 
-    '----- 4. sorting rules -----
+    '----- sorting rules -----
 
     <Fact>
     Public Sub RulesDialogAddReplaceReorderDeleteAndCancel()
@@ -533,7 +533,7 @@ Public Class MainJobTests
             End Sub)
     End Sub
 
-    '----- 5. layout -----
+    '----- layout -----
 
     ' Mono scales the forms to this machine's default font: the search window's buttons and list
     ' and the progress window's bar stay inside their windows.
