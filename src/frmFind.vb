@@ -188,8 +188,10 @@ Public Class frmFind
             Exit Sub
         End If
 
+        Dim nodePath As String
+        nodePath = "vmgViewer\" & Me.ListView1.Items(lst1.Index).SubItems(3).Text
         ' nodeSearch leaves the matching tree node in mySelectedNode.
-        nodeSearch(frm1.TreeView1.Nodes(0), "vmgViewer\" & Me.ListView1.Items(lst1.Index).SubItems(3).Text)
+        nodeSearch(frm1.TreeView1.Nodes(0), nodePath)
         frm1.TreeView1.SelectedNode = mySelectedNode
         mySelectedNode.Expand()
         frm1.ListView1.SelectedItems.Clear()

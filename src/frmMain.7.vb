@@ -34,6 +34,7 @@ Partial Public Class frmMain
         Dim gomibako As String             ' ごみ箱のパス
         Dim FolderName As String           ' 検索結果取得用
 
+        Dim tempStr As String
         Dim TempPath As String
 
         Dim w_Sr As StreamReader
@@ -110,7 +111,8 @@ Partial Public Class frmMain
 
         ' Saves major.minor followed by only the first digit of the build number, e.g. 2.3 build
         ' 41 gives "2.34".
-        SaveSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Settings", "Version", CStr(FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).FileMajorPart) + "." + CStr(FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).FileMinorPart) + Mid$(CStr(FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).FileBuildPart), 1, 1))
+        tempStr = CStr(FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).FileMajorPart) + "." + CStr(FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).FileMinorPart) + Mid$(CStr(FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).FileBuildPart), 1, 1)
+        SaveSetting(System.Reflection.Assembly.GetExecutingAssembly().GetName().Name, "Settings", "Version", tempStr)
 
         'テンポラリ領域をクリア
         HtmlClear()
