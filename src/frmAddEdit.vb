@@ -343,7 +343,7 @@ JUMP1:
         For Each Item As ListViewItem In ListView1.Items
             ' Rows are written as "address,name", the same order Load reads. The type column is
             ' not saved and is worked out again on load.
-            FullArray &= Item.SubItems(2).Text & "," & Item.SubItems(1).Text & Chr(&HD) & Chr(&HA)
+            FullArray &= Item.SubItems(2).Text & "," & Item.SubItems(1).Text & vbCrLf
         Next
 
         Dim filename As String = Path.Combine(MailPath, "address.txt")

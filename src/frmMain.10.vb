@@ -351,7 +351,7 @@ Partial Public Class frmMain
             ZenpathRev = "!!" & ZenpathRev
         End If
 
-        '各フォルダのフィルターの木両区畺ｮ寂
+        '各フォルダのフィルターの書き換え
         FilterDefChg(Motopath & "\", ZenpathRev & "\")
 
         ' The node is kept in tmptNode so it can be reselected after its siblings are sorted.
