@@ -1,3 +1,14 @@
+Option Strict Off
+Option Explicit On
+Imports System
+Imports System.io
+Imports System.Data.OleDb
+Imports System.Drawing
+Imports System.Drawing.Printing
+Imports System.Windows.Forms
+Imports System.Security.Cryptography
+Imports VB = Microsoft.VisualBasic
+Imports vmgCollection.ListView
 Imports System.Int32
 
 
@@ -66,6 +77,7 @@ Partial Public Class frmMain
     Dim addList As New ArrayList
     Dim nameList As New ArrayList
 
+#Region " Windows form designer-generated code "
     Private components As System.ComponentModel.IContainer
 
     Friend WithEvents ToolBarButton13 As System.Windows.Forms.ToolBarButton
@@ -201,6 +213,7 @@ Partial Public Class frmMain
 
     Friend WithEvents StatusBar1 As System.Windows.Forms.StatusBar
     Friend WithEvents Splitter3 As System.Windows.Forms.Splitter
+#End Region
 
     <STAThread()> _
     Public Shared Sub Main()

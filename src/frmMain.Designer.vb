@@ -1,6 +1,7 @@
 Partial Public Class frmMain
 	Inherits System.Windows.Forms.Form
 
+#Region "Windows フォーム デザイナで必要です。"
     ' メモ: 以下のプロシージャは Windows フォーム デザイナで必要です。
     ' Windows フォーム デザイナを使用して変更できます。
     ' コード エディタを使って変更しないでください。
@@ -517,5 +518,7 @@ Partial Public Class frmMain
         Me.ResumeLayout(False)
 
     End Sub
+
+#End Region
 
 End Class
